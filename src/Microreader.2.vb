@@ -1,0 +1,4 @@
+Partial Public Class Microreader
+    Inherits System.Windows.Forms.Form
+
+End Class
