@@ -1,4 +1,0 @@
-Partial Public Class Microreader
-    Inherits System.Windows.Forms.Form
-
-End Class
