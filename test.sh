@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Builds Microreader and its tests, and runs the tests one at a time: they share one X display.
 cd "$(dirname "$0")"
-. tools/env.sh tests/Microreader.Tests.vbproj
+. tools/env.sh tests/Microreader.Tests.vbproj tests/bin/Debug/net48
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: *//')
 cd tests/bin/Debug/net48
 mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" Microreader.Tests.dll \

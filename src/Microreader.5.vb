@@ -526,7 +526,7 @@ Partial Public Class Microreader
                         ' i is always even, so i / 2 is a whole number. A non-hex pair makes CLng
                         ' throw.
                         Result(i / 2) = CLng("&H" & Mid(strLine, i + 1, 2))
-                        Counter = i + 1
+                        Counter = i / 2 + 1
                     Next i
 
                     If SerialUtil.Send_Receive_Bin_COM_Script(Result, Counter, 100, tmparray) = False Then

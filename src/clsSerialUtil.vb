@@ -18,6 +18,8 @@ Public Class clsSerialUtil
     '------------------------------------------------------------------------------------------------------------------------------
     Public Sub New()
         InitializeComponent()
+        ' The port chosen in CB_Comport_SelectedIndexChanged, COM1 where none is stored.
+        PortName = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Microreader_MRD2", "Port", Nothing), "COM1")
     End Sub
 
     '------------------------------------------------------------------------------------------------------------------------------
