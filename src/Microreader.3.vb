@@ -241,6 +241,15 @@ Partial Public Class Microreader
 
     End Sub
 
+    Private Sub Button_Xon_Xoff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Xon.Click, Button_Xoff.Click
+        Dim tx_packet(100) As Byte
+        Dim rx_packet(100) As Byte
+
+        ' XON (11 hex) or XOFF (13 hex): Send_Receive_Bin_COM writes it as that one byte.
+        tx_packet(0) = If(sender Is Button_Xon, 17, 19)
+        SerialUtil.Send_Receive_Bin_COM(tx_packet, 1, 100, rx_packet)
+    End Sub
+
     Private Function Get_Lowbit_Frequency() As Long
         Dim i As Integer
         Dim packet As String = ""

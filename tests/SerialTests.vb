@@ -199,4 +199,50 @@ Public Class SerialTests
         Assert.True(Form.IsDisposed)
     End Sub
 
+    <Fact>
+    Sub XoffPausesAContinuousModeAndXonResumesIt()
+        Dim Form = MainForm()
+        Dim Frame(100) As Byte
+        Form.TabControl_TX_Protocol_Selection.SelectedIndex = 0
+        Form.Legacy_Microreader_LMP1.ComboBox_TX_CommandMode_CMD1_Mode_Cmd.SelectedItem = "Cont. Normal Mode"
+        Try
+            Click(Form.Button_Send)
+            Assert.True(Form.SerialUtil.Receive_Bin_COM(Frame))
+            Click(Form.Button_Xoff)
+            Assert.False(Form.SerialUtil.Receive_Bin_COM(Frame))
+            Click(Form.Button_Xon)
+            Assert.True(Form.SerialUtil.Receive_Bin_COM(Frame))
+            Assert.Equal(&H1C, Frame(2))
+        Finally
+            Form.Legacy_Microreader_LMP1.ComboBox_TX_CommandMode_CMD1_Mode_Cmd.SelectedItem = "Single"
+            Click(Form.Button_Send)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub ReaderTabLogsAContinuousModeUntilXoff()
+        Dim Form = MainForm()
+        Form.TB_Reader_Command.Text = "0102093239"
+        Form.CB_Reader_Calc_Length.Checked = False
+        Form.CB_Reader_AddBCC.Checked = False
+        Form.TB_Reader_RX.Clear()
+        Dim Ticks As Integer
+        Try
+            ' Should the button fail, the fourth tick sends XOFF itself, so that the loop ends.
+            WithTimer(Sub() Click(Form.Button_Reader_Send),
+                      Sub()
+                          Ticks += 1
+                          If Ticks = 1 Then Form.Button_Reader_Xoff.PerformClick()
+                          If Ticks = 4 Then Form.SerialUtil.Send_Receive_Bin_COM({19, 0, 0}, 1, 0, New Byte(100) {})
+                      End Sub, 1000)
+            Assert.InRange(Ticks, 1, 3)
+            Dim Frames = Form.TB_Reader_RX.Lines.Where(Function(Line) Line.StartsWith("010B1C")).Count
+            Assert.InRange(Frames, 3, 8)
+        Finally
+            Form.Button_Reader_Xon.PerformClick()
+            Form.TB_Reader_Command.Text = "0102083238"
+            Click(Form.Button_Reader_Send)
+        End Try
+    End Sub
+
 End Class
