@@ -175,9 +175,9 @@ Partial Public Class Microreader
         Application.DoEvents()
 
         Get_Firmware_Version(RXString)
-        ' When Get_Firmware_Version leaves RXString as "====", no further queries are sent and
-        ' only the error line is shown.
-        If Not RXString = "====" Then
+        ' When Get_Firmware_Version leaves RXString as "COM Error", no further queries are sent
+        ' and only the error line is shown.
+        If Not RXString = "COM Error" Then
             GenStr_Firmware_Version(RXString, StringToSend)
             ' This first assignment replaces the text; every later line appends. The order of
             ' calls below is the order of lines in the listing, and the empty lines separate

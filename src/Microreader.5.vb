@@ -206,6 +206,11 @@ Partial Public Class Microreader
                 Reader_Status.Get_Check_MPT_DataBCC_ECM(Answer)
                 .WriteElementString("Check_MPT_DataBCC", Answer)
                 '--------------------------
+                ' BLC Auto SOF Pattern
+                '--------------------------
+                Reader_Status.Get_BLC_Auto_SOF_Pattern(Answer)
+                .WriteElementString("BLC_Auto_SOF_Pattern", Answer)
+                '--------------------------
                 ' Status_SIG_IN0
                 '-------------------------- 
                 Reader_Status.Get_Status_SIG_IN0(Answer)
@@ -225,6 +230,11 @@ Partial Public Class Microreader
                 '--------------------------
                 Reader_Status.Get_Status_SIG_OUT1(Answer)
                 .WriteElementString("Status_SIG_OUT1", Answer)
+                '--------------------------
+                ' BSP send Low Bit Frequency
+                '--------------------------
+                Reader_Status.Get_BSP_send_LowBitFreq(Answer)
+                .WriteElementString("BSP_send_LowBitFreq", Answer)
 
                 '--------------------------
                 ' Demodulation Treshold 
@@ -335,6 +345,14 @@ Partial Public Class Microreader
         TabPage__Reader_Config.Text += vbCrLf
 
         '--------------------------
+        ' OKT Pin Timing
+        '--------------------------
+        Answer = mDoc.SelectSingleNode("/MRD2_Status/OKT_Pin_Timing").InnerText
+        Reader_Status.GenStr_OKT_Signal_Timing(Answer, Protocoll)
+        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TabPage__Reader_Config.Text += vbCrLf
+
+        '--------------------------
         ' STAT Pin Timing 
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/STAT_Pin_Mode").InnerText
@@ -424,6 +442,14 @@ Partial Public Class Microreader
         TabPage__Reader_Config.Text += vbCrLf
 
         '--------------------------
+        ' BLC Auto SOF Pattern
+        '--------------------------
+        Answer = mDoc.SelectSingleNode("/MRD2_Status/BLC_Auto_SOF_Pattern").InnerText
+        Reader_Status.GenStr_BLC_Auto_SOF_Pattern(Answer, Protocoll)
+        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TabPage__Reader_Config.Text += vbCrLf
+
+        '--------------------------
         ' Status_SIG_IN0
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Status_SIG_IN0").InnerText
@@ -448,6 +474,14 @@ Partial Public Class Microreader
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Status_SIG_OUT1").InnerText
         Reader_Status.GenStr_Status_SIG_OUT1(Answer, Protocoll)
+        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TabPage__Reader_Config.Text += vbCrLf
+
+        '--------------------------
+        ' BSP send Low Bit Frequency
+        '--------------------------
+        Answer = mDoc.SelectSingleNode("/MRD2_Status/BSP_send_LowBitFreq").InnerText
+        Reader_Status.GenStr_BSP_send_LowBitFreq(Answer, Protocoll)
         TabPage__Reader_Config.Text += Protocoll & vbCrLf
         TabPage__Reader_Config.Text += vbCrLf
 
