@@ -10,7 +10,7 @@ Public Class SerialTests
     End Function
 
     <Fact>
-    Sub StoredPortIsReadBack()
+    Sub StoredPortIsReadBackAndBaudRateSet()
         Dim Dialog = MainForm().SerialUtil
         Try
             Dialog.CB_Comport.Items.Add("USB Serial Port (COM3)")
@@ -19,7 +19,10 @@ Public Class SerialTests
             clsSerialUtil.Port.PortName = "COM1"
             Dim Restarted As New clsSerialUtil
             Assert.Equal("COM3", clsSerialUtil.Port.PortName)
+            Dialog.CB_Baudrate.SelectedItem = "115200"
+            Assert.Equal(115200, clsSerialUtil.Port.BaudRate)
         Finally
+            Dialog.CB_Baudrate.SelectedItem = "9600"
             Dialog.CB_Comport.Items.Clear()
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microreader_MRD2", "Port", "COM1")
             clsSerialUtil.Port.PortName = "COM1"
