@@ -158,13 +158,13 @@ class Reader:
         return HOST_ERROR_UNKNOWN_COMMAND
 
     def multipage(self, command, params):
+        if command not in (0x00, 0x01, 0x11, 0x15, 0x20):
+            return HOST_ERROR_UNKNOWN_COMMAND
         page = params[0] if command else 1
         if command == 0x11:
             self.mpt.write(page, params[1:11])
         elif command == 0x15:
             self.mpt.write(page, crc16(params[1:9]) + params[1:9])
-        elif command not in (0x00, 0x01, 0x20):
-            return HOST_ERROR_UNKNOWN_COMMAND
         return self.mpt.page(page) + bytes([page])
 
     def hdx_plus(self, command, params):
