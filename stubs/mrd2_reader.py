@@ -65,7 +65,10 @@ class Tag:
         self.id = bytes.fromhex(ident)
         self.page_size = page_size
         self.pages = {}
-        self.crc_id = crc16(self.id) + self.id
+
+    @property
+    def crc_id(self):
+        return crc16(self.id) + self.id
 
     def page(self, number):
         return self.pages.get(number, bytes(self.page_size))
@@ -176,7 +179,6 @@ class Reader:
         if command in (0x00, 0x17):
             if command == 0x17:  # Write AID
                 tag.id = params[:8]
-                tag.crc_id = crc16(tag.id) + tag.id
             return tag.crc_id
         if command in (0x01, 0x02):
             return tag.page(params[0])
