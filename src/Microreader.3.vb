@@ -181,11 +181,17 @@ Partial Public Class Microreader
 
         ReDim rx_packet(100)
 
+        ' The buffer holds 101 bytes, so at most 202 hex digits; "??" or "<>" from a composer box
+        ' is not sent.
+        If Not IsHexStr(TB_MR_TX_Data.Text) Or Len(TB_MR_TX_Data.Text) > 202 Then
+            MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
+            Exit Sub
+        End If
+
         ' Convert textbox string to byte array
         For i = 0 To Len(TB_MR_TX_Data.Text) - 2 Step 2
             ' Each pair of hex digits becomes one byte at index i / 2, so "0102" gives bytes 01
-            ' and 02. An odd trailing digit is skipped because the loop stops at Len - 2. The
-            ' buffer holds 101 bytes.
+            ' and 02. An odd trailing digit is skipped because the loop stops at Len - 2.
             tx_packet(i / 2) = CLng("&H" & Mid(TB_MR_TX_Data.Text, i + 1, 2))
         Next i
 
@@ -229,12 +235,15 @@ Partial Public Class Microreader
             Case ProtocolType.SetupMode
                 ' Skips the start and length bytes (4 characters) and drops the 2-character BCC,
                 ' leaving status plus data. For "0103AABBCCDD", 12 characters, Mid(5, 6) gives
-                ' "AABBCC".
-                Setup_Mode1.ReturnValues = Mid(TB_MR_RX_Data.Text, 5, Len(TB_MR_RX_Data.Text) - 6)
+                ' "AABBCC". An error text or a reply shorter than start, length and BCC has none.
+                Setup_Mode1.ReturnValues = If(Mid(TB_MR_RX_Data.Text, 1, 2) = "01" And Len(TB_MR_RX_Data.Text) >= 6, Mid(TB_MR_RX_Data.Text, 5, Len(TB_MR_RX_Data.Text) - 6), "")
         End Select
 
         If CheckBox_Get_Lowbit_Frequency.Checked Then
-            TextBox_Low_Bit_Frequency.Text = Get_Lowbit_Frequency()
+            TextBox_Low_Bit_Frequency.Text = ""
+            Dim Frequency As Long = Get_Lowbit_Frequency()
+            ' A failed read has written its error text here, which its 0 must not replace.
+            If TextBox_Low_Bit_Frequency.Text = "" Then TextBox_Low_Bit_Frequency.Text = Frequency
         Else
             TextBox_Low_Bit_Frequency.Text = ""
         End If

@@ -61,7 +61,11 @@ Partial Public Class Microreader
         TB_Reader_TX.Text = CommandString
 
         ' Hex pairs are packed into bytes from index 0. The buffer holds 101 bytes (indices 0 to
-        ' 100).
+        ' 100), so at most 202 hex digits.
+        If Not IsHexStr(CommandString) Or Len(CommandString) > 202 Then
+            MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
+            Exit Sub
+        End If
         For i = 0 To Len(CommandString) - 2 Step 2
             ByteArray_TX(i / 2) = CLng("&H" & Mid(CommandString, i + 1, 2))
         Next i

@@ -555,10 +555,13 @@ Partial Public Class Microreader
 
                     ' Each pair of hex characters becomes one byte, and a trailing odd character
                     ' is ignored. Result holds 101 bytes, so a line can carry at most 202 hex
-                    ' characters.
+                    ' characters; another line stops the script.
+                    If Not IsHexStr(strLine) Or Len(strLine) > 202 Then
+                        MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
+                        Exit Sub
+                    End If
                     For i = 0 To Len(strLine) - 2 Step 2
-                        ' i is always even, so i / 2 is a whole number. A non-hex pair makes CLng
-                        ' throw.
+                        ' i is always even, so i / 2 is a whole number.
                         Result(i / 2) = CLng("&H" & Mid(strLine, i + 1, 2))
                         Counter = i / 2 + 1
                     Next i
@@ -667,6 +670,10 @@ Partial Public Class Microreader
 
             ' Same hex parsing as the script. An empty or one-character command leaves Result all
             ' zeros.
+            If Not IsHexStr(Tmp_CMD) Or Len(Tmp_CMD) > 202 Then
+                MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
+                Exit Sub
+            End If
             For i = 0 To Len(Tmp_CMD) - 2 Step 2
                 Result(i / 2) = CLng("&H" & Mid(Tmp_CMD, i + 1, 2))
             Next i

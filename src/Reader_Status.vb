@@ -23,7 +23,8 @@ Module Reader_Status
                 ' Yes: assemble version high en version low number
                 Result = Mid$(Answer, 5, 2) & Mid$(Answer, 7, 2)
             Else
-                ' The placeholder has four characters, the same length as a valid result.
+                ' The placeholder has four characters, the same length as a valid result, but no
+                ' hex digits, so GenStr_Firmware_Version shows it as a Length Error.
                 Result = "----"
             End If
         Else
@@ -36,7 +37,7 @@ Module Reader_Status
 
     Public Sub GenStr_Firmware_Version(ByRef Result As Object, ByRef Resultstring As Object)
         ' A "COM Error" result has 9 characters, so it takes the "Length Error" branch.
-        If Len(Result) = 4 Then
+        If Len(Result) = 4 And Utility.IsHexStr(Result) Then
             Resultstring = "Firmware Version:        " & vbTab
             ' Each byte is shown in decimal, so "010A" gives "V1.10".
             Resultstring += "V" & CLng("&h" & Mid$(CStr(Result), 1, 2)) & "." & CLng("&h" & Mid$(CStr(Result), 3, 2))
@@ -74,7 +75,7 @@ Module Reader_Status
     ' --------------------------------------------- GenStr_Protocol_Version ---------------------------------------------
 
     Public Sub GenStr_Protocol_Version(ByRef Result As Object, ByRef Resultstring As Object)
-        If Len(Result) = 4 Then
+        If Len(Result) = 4 And Utility.IsHexStr(Result) Then
             Resultstring = "Protocol Version:        " & vbTab
             Resultstring += "V" & CLng("&h" & Mid$(CStr(Result), 1, 2)) & "." & CLng("&h" & Mid$(CStr(Result), 3, 2))
         Else
@@ -111,7 +112,7 @@ Module Reader_Status
     ' ----------------------------------------------- GenStr_HW_Type --------------------------------------------------------
 
     Public Sub GenStr_HW_Type(ByRef Result As Object, ByRef Resultstring As Object)
-        If Len(Result) = 4 Then
+        If Len(Result) = 4 And Utility.IsHexStr(Result) Then
             Resultstring = "Hardware_Type:        " & vbTab
             Resultstring += "V" & CLng("&h" & Mid$(CStr(Result), 1, 2)) & "." & CLng("&h" & Mid$(CStr(Result), 3, 2))
         Else
@@ -190,7 +191,7 @@ Module Reader_Status
 
     Public Sub GenStr_PWM_Timing(ByRef Result As Object, ByRef Resultstring As Object)
         ' Result is expected as four 16-bit values of four hex digits each.
-        If Len(Result) = 16 Then
+        If Len(Result) = 16 And Utility.IsHexStr(Result) Then
             Resultstring = "PWM (Automotive) Timing: " & vbTab
             ' Each group is shown in decimal microseconds. "0578055000950155" gives toffL 1400,
             ' tonL 1360, toffH 149 and tonH 341. Four hex digits reach at most 65535.
@@ -231,7 +232,7 @@ Module Reader_Status
     ' ------------------------------------------------ GenStr_PWM_RW_Timing --------------------------------------------------------
 
     Public Sub GenStr_PWM_RW_Timing(ByRef Result As Object, ByRef Resultstring As Object)
-        If Len(Result) = 16 Then
+        If Len(Result) = 16 And Utility.IsHexStr(Result) Then
             Resultstring = "PWM RW MPT Timing:       " & vbTab
             ' Same layout and conversion as the PWM timing line above.
             Resultstring += "toffL: " & CLng("&h" & Mid$(CStr(Result), 1, 4)) & "µs; " & _
@@ -271,7 +272,7 @@ Module Reader_Status
     ' ------------------------------------------------ GenStr_PPM_Timing --------------------------------------------------------
 
     Public Sub GenStr_PPM_Timing(ByRef Result As Object, ByRef Resultstring As Object)
-        If Len(Result) = 16 Then
+        If Len(Result) = 16 And Utility.IsHexStr(Result) Then
             Resultstring = "PPM Timing:              " & vbTab
             ' Same layout and conversion as the PWM timing line above.
             Resultstring += "toffL: " & CLng("&h" & Mid$(CStr(Result), 1, 4)) & "µs; " & _
@@ -312,7 +313,7 @@ Module Reader_Status
     ' ------------------------------------------------ GenStr_BLC_HDXplus_Timing --------------------------------------------------------
 
     Public Sub GenStr_BLC_HDXplus_Timing(ByRef Result As Object, ByRef Resultstring As Object)
-        If Len(Result) = 32 Then
+        If Len(Result) = 32 And Utility.IsHexStr(Result) Then
             Resultstring = "BLC (HDX+) Timing:       " & vbTab
             ' Same four-digit grouping as the PWM lines, with eight values in this order: SOF, low
             ' bit, high bit and EOF, each off then on.
@@ -356,7 +357,7 @@ Module Reader_Status
     ' ------------------------------------------------ GenStr_BLC_Auto_Timing --------------------------------------------------------
 
     Public Sub GenStr_BLC_Auto_Timing(ByRef Result As Object, ByRef Resultstring As Object)
-        If Len(Result) = 32 Then
+        If Len(Result) = 32 And Utility.IsHexStr(Result) Then
             Resultstring = "BLC (Automotive) Timing: " & vbTab
             ' Same layout and conversion as the HDX+ line above.
             Resultstring += "SOFoff: " & CLng("&h" & Mid$(CStr(Result), 1, 4)) & "µs; " & _
@@ -402,7 +403,7 @@ Module Reader_Status
     ' ---------------------------------------------- GenStr_Duration_Powerburst1 ---------------------------------------------
 
     Public Sub GenStr_Duration_Powerburst1(ByRef Result As Object, ByRef Resultstring As Object)
-        If Len(Result) = 4 Then
+        If Len(Result) = 4 And Utility.IsHexStr(Result) Then
             Resultstring = "Duration Power Burst 1:  " & vbTab
             ' The value is in milliseconds, up to 65535: "03E8" gives 1000 ms.
             Resultstring += CLng("&h" & Mid$(CStr(Result), 1, 4)) & "ms "
@@ -439,7 +440,7 @@ Module Reader_Status
     ' ---------------------------------------------- GenStr_Duration_Powerburst2 ---------------------------------------------
 
     Public Sub GenStr_Duration_Powerburst2(ByRef Result As Object, ByRef Resultstring As Object)
-        If Len(Result) = 4 Then
+        If Len(Result) = 4 And Utility.IsHexStr(Result) Then
             Resultstring = "Duration Power Burst 2:  " & vbTab
             Resultstring += CLng("&h" & Mid$(CStr(Result), 1, 4)) & "ms "
         Else
@@ -752,7 +753,7 @@ Module Reader_Status
     ' ---------------------------------------------- GenStr_OKT_Signal_Timing ---------------------------------------------
 
     Public Sub GenStr_OKT_Signal_Timing(ByRef Result As Object, ByRef Resultstring As Object)
-        If Len(Result) = 2 Then
+        If Len(Result) = 2 And Utility.IsHexStr(Result) Then
             Resultstring = "Duration of OKT Signal:  " & vbTab
             ' One byte in milliseconds, 0 to 255: "FA" gives 250 ms.
             Resultstring += CLng("&h" & Mid$(CStr(Result), 1, 2)) & "ms "

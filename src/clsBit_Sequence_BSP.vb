@@ -179,7 +179,7 @@ Public Class clsBit_Sequence_BSP
             CMD1Value = CMD1Value + 8
             Textbox_Power_Burst_1_Timing.Enabled = True
 
-            If IsNumeric(Textbox_Power_Burst_1_Timing.Text) Then
+            If IsNumeric(Textbox_Power_Burst_1_Timing.Text) AndAlso Textbox_Power_Burst_1_Timing.Text >= 0 Then
 
                 If CUInt(Textbox_Power_Burst_1_Timing.Text) < 65536 Then      ' check maximum value for Power_Pause
                     Dim LSB As Byte
@@ -201,7 +201,7 @@ Public Class clsBit_Sequence_BSP
                 End If
             Else
                 ' "??" stands in the command string in place of a byte when the text is not
-                ' numeric.
+                ' numeric or is negative.
                 pProtocolDataBytes.PowerBurst1 = "??"
                 pProtocolDataBytes.PowerPause = "??"
             End If
@@ -214,7 +214,7 @@ Public Class clsBit_Sequence_BSP
         If CheckBox_CMD1_Power_Burst_2.Checked Then
             CMD1Value = CMD1Value + 32
             Textbox_Power_Burst_2_Timing.Enabled = True
-            If IsNumeric(Textbox_Power_Burst_2_Timing.Text) Then
+            If IsNumeric(Textbox_Power_Burst_2_Timing.Text) AndAlso Textbox_Power_Burst_2_Timing.Text >= 0 Then
                 If CInt(Textbox_Power_Burst_2_Timing.Text) < 65536 Then      ' check maximum value for Power_Pause
                     Dim LSB As Byte
                     Dim MSB As Byte
@@ -253,6 +253,8 @@ Public Class clsBit_Sequence_BSP
 
             If Len(Me.TextBox_Data_TX_Bits.Text) = 0 Then
                 pProtocolDataBytes.Data(0) = "00"
+            ElseIf Not IsNumeric(Me.TextBox_Data_TX_Bits.Text) Then
+                pProtocolDataBytes.Data(0) = "??"
             Else
                 ' TX bits is read as decimal. Values above 255 give more than two hex digits and
                 ' widen the field.
@@ -263,6 +265,8 @@ Public Class clsBit_Sequence_BSP
                 pProtocolDataBytes.Data(1) = Mid(Me.TextBox_Data_Data.Text, 1, 1).PadLeft(2, "0")
                 If Len(Me.TextBox_Expected_RX_Bytes.Text) = 0 Then
                     pProtocolDataBytes.Data(2) = "00"
+                ElseIf Not IsNumeric(Me.TextBox_Expected_RX_Bytes.Text) Then
+                    pProtocolDataBytes.Data(2) = "??"
                 Else
                     ' Hex reads the text as a decimal number, so "13" becomes "0D".
                     pProtocolDataBytes.Data(2) = Hex(Me.TextBox_Expected_RX_Bytes.Text).PadLeft(2, "0")
@@ -289,6 +293,8 @@ Public Class clsBit_Sequence_BSP
                 ' empty data text the loop does not run and the RX byte lands in Data(1).
                 If Len(Me.TextBox_Expected_RX_Bytes.Text) = 0 Then
                     pProtocolDataBytes.Data(j) = "00"
+                ElseIf Not IsNumeric(Me.TextBox_Expected_RX_Bytes.Text) Then
+                    pProtocolDataBytes.Data(j) = "??"
                 Else
                     pProtocolDataBytes.Data(j) = Hex(Me.TextBox_Expected_RX_Bytes.Text).PadLeft(2, "0")
                 End If
@@ -302,6 +308,8 @@ Public Class clsBit_Sequence_BSP
                 ' Without data, Data(0) carries only the RX byte. An empty RX box gives "FF" here,
                 ' rather than the "00" used when data is on.
                 pProtocolDataBytes.Data(0) = "FF"
+            ElseIf Not IsNumeric(Me.TextBox_Expected_RX_Bytes.Text) Then
+                pProtocolDataBytes.Data(0) = "??"
             Else
                 pProtocolDataBytes.Data(0) = Hex(Me.TextBox_Expected_RX_Bytes.Text).PadLeft(2, "0")
 

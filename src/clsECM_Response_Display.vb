@@ -197,6 +197,8 @@ Public Class clsECM_Response_Display
         b = "Raw Data (LSB...MSB)"
 
         ' Skips start, length and both status bytes (8 characters) and drops the 2 BCC characters.
+        ' Any number of raw bytes may follow the status bytes.
+        If CheckLength(Math.Max(Len(TextBox_RX_from_Reader.Text) \ 2 - 3, 2)) Then Exit Sub
         Call DispData1(Mid(TextBox_RX_from_Reader.Text, 9, Len(TextBox_RX_from_Reader.Text) - 10), b)
 
     End Sub
@@ -207,7 +209,8 @@ Public Class clsECM_Response_Display
         b = "Low Bit Frequency"
 
         ' The first three data bytes are shown as a decimal number; the raw data starts after them
-        ' at character 15.
+        ' at character 15, any number of bytes.
+        If CheckLength(Math.Max(Len(TextBox_RX_from_Reader.Text) \ 2 - 3, 5)) Then Exit Sub
         Call DispData1(CStr(CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 9, 6))), b)
 
         b = "Raw Data (LSB...MSB)"
@@ -423,9 +426,10 @@ Public Class clsECM_Response_Display
         ' earlier reply.
         If StatusByte2 >= 128 Then
             pRawDataResponse = True
+            pLowBitFreqResponse = False
             Call Status2Description("Raw Data Response")
 
-            If StatusByte2 >= 16 Then
+            If StatusByte2 And 16 Then
                 pLowBitFreqResponse = True
                 Call Status2Description("Low Bit Freq. + Raw Data Response")
             End If
@@ -486,10 +490,11 @@ Public Class clsECM_Response_Display
     Private Function CheckLength(ByVal Length As Integer) As Boolean
 
         ' Counts the bytes between the length byte and the BCC, so the two status bytes are
-        ' included. Example: a 30-character reply gives 30 / 2 - 3 = 12.
+        ' included. Example: a 30-character reply gives 30 / 2 - 3 = 12. An odd count of
+        ' characters is no whole frame.
         pResponseLength = (Len(TextBox_RX_from_Reader.Text) / 2) - 3
 
-        If (Length <> pResponseLength) Or (pResponseLength <> CInt(CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 3, 2)))) Then
+        If (Length <> pResponseLength) Or (Len(TextBox_RX_from_Reader.Text) Mod 2 = 1) Or (pResponseLength <> CInt(CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 3, 2)))) Then
             TextBox_SelectionStatus.Text = "Response length error"
             Indicator_LengthByte.Text = "Length Byte Error"
             Indicator_LengthByte.BackColor = Color.Tomato

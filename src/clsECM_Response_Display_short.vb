@@ -150,8 +150,8 @@ Public Class clsECM_Response_Display_short
             '
             ' ====================================================== '
             If DecodeStatusCodes() Then
-                ' The raw data paths never call CheckLength, so the length indicator keeps its
-                ' previous state.
+                ' The raw data paths take any length from their fixed bytes on, as long as the
+                ' length byte counts it.
                 If pRawDataResponse Then
                     If pLowBitFreqResponse Then
                         TextBox_SelectionStatus.Text = "Low Bit Freq. + Raw Data"
@@ -227,12 +227,14 @@ Public Class clsECM_Response_Display_short
     Private Sub DecodeRAW()
         ' Everything after the two status bytes except the BCC. Example: a 30 char frame gives
         ' chars 9 to 28.
+        If CheckLength(Math.Max(Len(TextBox_RX_from_Reader.Text) \ 2 - 3, 2)) Then Exit Sub
         DispData1(Mid(TextBox_RX_from_Reader.Text, 9, Len(TextBox_RX_from_Reader.Text) - 10), "Raw Data (LSB...MSB)")
     End Sub
 
     Private Sub DecodeLowBitFreq_RAW()
         ' The first three bytes after the status are shown in decimal Hz, e.g. "0003E8" gives
         ' 1000. The raw data starts after them.
+        If CheckLength(Math.Max(Len(TextBox_RX_from_Reader.Text) \ 2 - 3, 5)) Then Exit Sub
         DispData1(CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 9, 6)), "Hz Low Bit Frequency")
         DispData2(Mid(TextBox_RX_from_Reader.Text, 15, Len(TextBox_RX_from_Reader.Text) - 16), "Raw Data (LSB...MSB)")
     End Sub
@@ -501,9 +503,9 @@ Public Class clsECM_Response_Display_short
 
         ' Counts the bytes between the length byte and the BCC, which are the two status bytes
         ' plus the data. Example: 30 hex chars is 15 bytes, minus start, length and BCC, giving 12
-        ' (&HC).
+        ' (&HC). An odd count of chars is no whole frame.
         pResponseLength = (Len(TextBox_RX_from_Reader.Text) / 2) - 3
-        If (Length <> pResponseLength) Or (pResponseLength <> CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 3, 2))) Then
+        If (Length <> pResponseLength) Or (Len(TextBox_RX_from_Reader.Text) Mod 2 = 1) Or (pResponseLength <> CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 3, 2))) Then
             TextBox_SelectionStatus.Text = "Response length error"
             Indicator_LengthByte.Text = "Length Byte Error"
             Indicator_LengthByte.BackColor = Color.Tomato

@@ -838,12 +838,11 @@ Public Class clsEasy_Code_Mode
     End Sub
     Private Sub TextBox_Param1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox_Param1.TextChanged
 
-        ' The Len check keeps CDbl away from an empty box. CDbl sits in the inner If because And
-        ' evaluates all of its operands.
+        ' An empty box leaves the data field as it is.
         If ComboBox_Command.Text = Program And ComboBox_Device.Text = PaLFI_Transponder And Len(TextBox_Param1.Text) > 0 Then
-            ' Non-numeric text here throws InvalidCastException from CDbl. The page-1/2 rule must
-            ' stay in step with the PaLFI Program branch in GenOutputData.
-            If CDbl(TextBox_Param1.Text) = 1 Or CDbl(TextBox_Param1.Text) = 2 Then
+            ' Val reads the leading digits, so text that is no number counts as 0. The page-1/2
+            ' rule must stay in step with the PaLFI Program branch in GenOutputData.
+            If Val(TextBox_Param1.Text) = 1 Or Val(TextBox_Param1.Text) = 2 Then
                 TextBox_Param2.MaxLength = 2
                 Help_Param2.Text = "Write Data hex (8 bits)"
                 ' Lowering MaxLength does not shorten text already in the box, which is why the
@@ -865,7 +864,7 @@ Public Class clsEasy_Code_Mode
         ' Same page-1/2 rule as for Program, but for Selective Program the page number is in
         ' Param2 and the data is in Param3.
         If ComboBox_Command.Text = Selective_Program And ComboBox_Device.Text = PaLFI_Transponder And Len(TextBox_Param2.Text) > 0 Then
-            If CDbl(TextBox_Param2.Text) = 1 Or CDbl(TextBox_Param2.Text) = 2 Then
+            If Val(TextBox_Param2.Text) = 1 Or Val(TextBox_Param2.Text) = 2 Then
                 TextBox_Param3.MaxLength = 2
                 Help_Param3.Text = "Write Data hex (8 bits)"
                 If Len(TextBox_Param3.Text) > 2 Then
@@ -928,8 +927,8 @@ Public Class clsEasy_Code_Mode
         Dim Param3 As String
         Dim Param4 As String
 
-        ' Empty boxes become "0". Hex() then gets a number for decimal fields, and padded hex
-        ' fields become all zeros.
+        ' Empty boxes become "0". Val then gives 0 for decimal fields, and padded hex fields
+        ' become all zeros.
         If Len(TextBox_Param1.Text) = 0 Then
             Param1 = "0"
         Else
@@ -970,29 +969,29 @@ Public Class clsEasy_Code_Mode
             Case Charge_Only_Read
             Case General_Read
                 If SelectedDevice = MPT_Transponder Or SelectedDevice = HDXplus_Transponder Then
-                    ' Hex() takes the decimal text and converts it: "12" becomes "C", padded to
-                    ' "0C". Non-numeric text throws InvalidCastException.
-                    CmdData += Hex(Param1).PadLeft(2, "0")
+                    ' Val reads the decimal text and Hex() converts it: "12" becomes "C", padded
+                    ' to "0C". Text that is no number counts from its leading digits, or as 0.
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0")
                 End If
                 If SelectedDevice = PaLFI_Transponder Then
-                    CmdData += Hex(Param1).PadLeft(2, "0")
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0")
                 End If
             Case Selective_Read
                 If SelectedDevice = HDXplus_Transponder Then
                     ' The UID is hex text used as typed and left-padded to 12 digits (6 bytes).
                     ' The block number is decimal and is converted.
-                    CmdData += Param1.PadLeft(12, "0") & Hex(Param2).PadLeft(2, "0")
+                    CmdData += Param1.PadLeft(12, "0") & Hex(Val(Param2)).PadLeft(2, "0")
                 End If
                 If SelectedDevice = PaLFI_Transponder Then
-                    CmdData += Param1.PadLeft(2, "0") & Hex(Param2).PadLeft(2, "0")
+                    CmdData += Param1.PadLeft(2, "0") & Hex(Val(Param2)).PadLeft(2, "0")
                 End If
             Case Read_Multi_Block
                 If SelectedDevice = HDXplus_Transponder Then
-                    CmdData += Hex(TextBox_Param1.Text).PadLeft(2, "0")
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0")
                 End If
             Case Selective_Read_Multi_Block
                 If SelectedDevice = HDXplus_Transponder Then
-                    CmdData += Param1.PadLeft(12, "0") & Hex(Param2).PadLeft(2, "0")
+                    CmdData += Param1.PadLeft(12, "0") & Hex(Val(Param2)).PadLeft(2, "0")
                 End If
             Case Read_UID
             Case Read_Config
@@ -1008,39 +1007,39 @@ Public Class clsEasy_Code_Mode
                 If SelectedDevice = MPT_Transponder Then
                     ' The page number is decimal and is converted. The write data is hex text
                     ' padded to 20 digits (10 bytes).
-                    CmdData += Hex(Param1).PadLeft(2, "0") & Param2.PadLeft(20, "0")
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0") & Param2.PadLeft(20, "0")
                 End If
                 If SelectedDevice = HDXplus_Transponder Then
-                    CmdData += Hex(Param1).PadLeft(2, "0") & Param2.PadLeft(8, "0")
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0") & Param2.PadLeft(8, "0")
                 End If
                 If SelectedDevice = PaLFI_Transponder Then
-                    ' Param1 is text compared with a number, so "01" also counts as page 1. Pages
+                    ' Val(Param1) is compared as a number, so "01" also counts as page 1. Pages
                     ' 1 and 2 take one data byte; all other pages take five.
-                    If Param1 = 1 Or Param1 = 2 Then
-                        CmdData += Hex(Param1).PadLeft(2, "0") & Param2.PadLeft(2, "0")
+                    If Val(Param1) = 1 Or Val(Param1) = 2 Then
+                        CmdData += Hex(Val(Param1)).PadLeft(2, "0") & Param2.PadLeft(2, "0")
                     Else
-                        CmdData += Hex(Param1).PadLeft(2, "0") & Param2.PadLeft(10, "0")
+                        CmdData += Hex(Val(Param1)).PadLeft(2, "0") & Param2.PadLeft(10, "0")
                     End If
                 End If
             Case Selective_Program
                 If SelectedDevice = HDXplus_Transponder Then
-                    CmdData += Param1.PadLeft(12, "0") & Hex(Param2).PadLeft(2, "0") & Param3.PadLeft(8, "0")
+                    CmdData += Param1.PadLeft(12, "0") & Hex(Val(Param2)).PadLeft(2, "0") & Param3.PadLeft(8, "0")
                 End If
                 If SelectedDevice = PaLFI_Transponder Then
                     ' Same page rule as Program, applied to the page number in Param2.
-                    If Param2 = 1 Or Param2 = 2 Then
-                        CmdData += Param1.PadLeft(2, "0") & Hex(Param2).PadLeft(2, "0") & Param3.PadLeft(2, "0")
+                    If Val(Param2) = 1 Or Val(Param2) = 2 Then
+                        CmdData += Param1.PadLeft(2, "0") & Hex(Val(Param2)).PadLeft(2, "0") & Param3.PadLeft(2, "0")
                     Else
-                        CmdData += Param1.PadLeft(2, "0") & Hex(Param2).PadLeft(2, "0") & Param3.PadLeft(10, "0")
+                        CmdData += Param1.PadLeft(2, "0") & Hex(Val(Param2)).PadLeft(2, "0") & Param3.PadLeft(10, "0")
                     End If
                 End If
             Case Program_Multi_Blocks
                 If SelectedDevice = HDXplus_Transponder Then
-                    CmdData += Hex(Param1).PadLeft(2, "0") & Param2.PadLeft(8, "0") & Param3.PadLeft(8, "0")
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0") & Param2.PadLeft(8, "0") & Param3.PadLeft(8, "0")
                 End If
             Case Selective_Program_Multi_Blocks
                 If SelectedDevice = HDXplus_Transponder Then
-                    CmdData += Param1.PadLeft(12, "0") & Hex(Param2).PadLeft(2, "0") & Param3.PadLeft(8, "0") & Param4.PadLeft(8, "0")
+                    CmdData += Param1.PadLeft(12, "0") & Hex(Val(Param2)).PadLeft(2, "0") & Param3.PadLeft(8, "0") & Param4.PadLeft(8, "0")
                 End If
             Case Program_and_calc_CRC
                 If SelectedDevice = RW_Transponder Then
@@ -1050,7 +1049,7 @@ Public Class clsEasy_Code_Mode
                     CmdData += Param1.PadLeft(2, "0") & Param2.PadLeft(2, "0") & Param3.PadLeft(16, "0")
                 End If
                 If SelectedDevice = MPT_Transponder Then
-                    CmdData += Hex(Param1).PadLeft(2, "0") & Param2.PadLeft(16, "0")
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0") & Param2.PadLeft(16, "0")
                 End If
             Case Write_Config
                 If SelectedDevice = HDXplus_Transponder Then
@@ -1078,25 +1077,25 @@ Public Class clsEasy_Code_Mode
                 End If
             Case Lock
                 If SelectedDevice = MPT_Transponder Or SelectedDevice = HDXplus_Transponder Then
-                    CmdData += Hex(Param1).PadLeft(2, "0")
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0")
                 End If
                 If SelectedDevice = PaLFI_Transponder Then
-                    CmdData += Hex(Param1).PadLeft(2, "0")
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0")
                 End If
             Case Selective_Lock
                 If SelectedDevice = HDXplus_Transponder Then
-                    CmdData += Param1.PadLeft(12, "0") & Hex(Param2).PadLeft(2, "0")
+                    CmdData += Param1.PadLeft(12, "0") & Hex(Val(Param2)).PadLeft(2, "0")
                 End If
                 If SelectedDevice = PaLFI_Transponder Then
-                    CmdData += Param1.PadLeft(2, "0") & Hex(Param2).PadLeft(2, "0")
+                    CmdData += Param1.PadLeft(2, "0") & Hex(Val(Param2)).PadLeft(2, "0")
                 End If
             Case Protect
                 If SelectedDevice = PaLFI_Transponder Then
-                    CmdData += Hex(Param1).PadLeft(2, "0")
+                    CmdData += Hex(Val(Param1)).PadLeft(2, "0")
                 End If
             Case Selective_Protect
                 If SelectedDevice = PaLFI_Transponder Then
-                    CmdData += Param1.PadLeft(2, "0") & Hex(Param2).PadLeft(2, "0")
+                    CmdData += Param1.PadLeft(2, "0") & Hex(Val(Param2)).PadLeft(2, "0")
                 End If
 
             Case Battery_Check
@@ -1105,7 +1104,7 @@ Public Class clsEasy_Code_Mode
                 If SelectedDevice = PaLFI_Transponder Then
                     ' The access time is decimal milliseconds converted to 4 hex digits (2 bytes).
                     ' A MaxLength of 4 caps it at 9999, which is "270F".
-                    CmdData += Param1.PadLeft(12, "0") & Hex(Param2).PadLeft(4, "0")
+                    CmdData += Param1.PadLeft(12, "0") & Hex(Val(Param2)).PadLeft(4, "0")
                 End If
         End Select
         ' Splits CmdData into two-character slots. Example: Lock on page 5 of an HDX+ tag gives

@@ -63,7 +63,7 @@ Public Class clsLegacy_Microreader_LMP
         ' This and the SelectedIndex assignment above fire their change handlers, so a frame is
         ' built during construction. LegacyMicroreader_Changed fires before any host can
         ' subscribe. A host should read ProtocolString or set UpdateProtocol after attaching its
-        ' handler.
+        ' handler; the frame is built once more below, without field 2.
         Me.CheckBox_TX_CommandMode_CMD1_Power_Burst_1.Checked = True
 
         ' Field 2 starts hidden and disabled, matching the expansion checkbox being unchecked. The
@@ -71,6 +71,7 @@ Public Class clsLegacy_Microreader_LMP
         Me.TempCmd2Tab = Me.TabControl_TX_CommandMode_Command_Fields.TabPages(1)
         Me.TabControl_TX_CommandMode_Command_Fields.TabPages.RemoveAt(1)
         Me.TabPage_TX_CommandMode_Command_Field_2.Enabled = False
+        GenerateProtocolData()
     End Sub
 
 
@@ -206,11 +207,11 @@ Public Class clsLegacy_Microreader_LMP
             cmdreader = cmdreader + 8
             Textbox_TX_CommandMode_Power_Burst_1_Timing.Enabled = True
 
-            If IsNumeric(Me.Textbox_TX_CommandMode_Power_Burst_1_Timing.Text) Then
-                ' Values up to 255 become one byte, e.g. 50 gives "32". Values of 256 and above
-                ' are clamped to "FF", and non-numeric text gives "??".
+            If IsNumeric(Me.Textbox_TX_CommandMode_Power_Burst_1_Timing.Text) AndAlso Me.Textbox_TX_CommandMode_Power_Burst_1_Timing.Text >= 0 Then
+                ' Values up to 255 become one byte, e.g. 50 gives "32", a fraction dropped. Values
+                ' of 256 and above are clamped to "FF", and negative or non-numeric text gives "??".
                 If Me.Textbox_TX_CommandMode_Power_Burst_1_Timing.Text < 256 Then
-                    pProtocolDataBytes.PowerBurst1 = Convert.ToString(Convert.ToByte(Me.Textbox_TX_CommandMode_Power_Burst_1_Timing.Text), 16).PadLeft(2, "0").ToUpper
+                    pProtocolDataBytes.PowerBurst1 = Convert.ToString(Convert.ToByte(Fix(Me.Textbox_TX_CommandMode_Power_Burst_1_Timing.Text)), 16).PadLeft(2, "0").ToUpper
                 Else 'over limit
                     pProtocolDataBytes.PowerBurst1 = "FF"
                 End If
@@ -226,9 +227,9 @@ Public Class clsLegacy_Microreader_LMP
         If Me.CheckBox_TX_CommandMode_CMD1_Power_Pause_Duration.Checked Then
             cmdreader = cmdreader + 16
             Textbox_TX_CommandMode_Power_Power_Pause_Duration_Timing.Enabled = True
-            If IsNumeric(Me.Textbox_TX_CommandMode_Power_Power_Pause_Duration_Timing.Text) Then
+            If IsNumeric(Me.Textbox_TX_CommandMode_Power_Power_Pause_Duration_Timing.Text) AndAlso Me.Textbox_TX_CommandMode_Power_Power_Pause_Duration_Timing.Text >= 0 Then
                 If Me.Textbox_TX_CommandMode_Power_Power_Pause_Duration_Timing.Text < 256 Then
-                    pProtocolDataBytes.PowerPause = Convert.ToString(Convert.ToByte(Me.Textbox_TX_CommandMode_Power_Power_Pause_Duration_Timing.Text), 16).PadLeft(2, "0").ToUpper
+                    pProtocolDataBytes.PowerPause = Convert.ToString(Convert.ToByte(Fix(Me.Textbox_TX_CommandMode_Power_Power_Pause_Duration_Timing.Text)), 16).PadLeft(2, "0").ToUpper
                 Else 'over limit
                     pProtocolDataBytes.PowerPause = "FF"
                 End If
@@ -245,9 +246,9 @@ Public Class clsLegacy_Microreader_LMP
         If Me.CheckBox_TX_CommandMode_CMD1_Power_Burst_2.Checked Then
             cmdreader = cmdreader + 32
             Textbox_TX_CommandMode_Power_Power_Burst_2_Timing.Enabled = True
-            If IsNumeric(Me.Textbox_TX_CommandMode_Power_Power_Burst_2_Timing.Text) Then
+            If IsNumeric(Me.Textbox_TX_CommandMode_Power_Power_Burst_2_Timing.Text) AndAlso Me.Textbox_TX_CommandMode_Power_Power_Burst_2_Timing.Text >= 0 Then
                 If Me.Textbox_TX_CommandMode_Power_Power_Burst_2_Timing.Text < 256 Then
-                    pProtocolDataBytes.PowerBurst2 = Convert.ToString(Convert.ToByte(Me.Textbox_TX_CommandMode_Power_Power_Burst_2_Timing.Text), 16).PadLeft(2, "0").ToUpper
+                    pProtocolDataBytes.PowerBurst2 = Convert.ToString(Convert.ToByte(Fix(Me.Textbox_TX_CommandMode_Power_Power_Burst_2_Timing.Text)), 16).PadLeft(2, "0").ToUpper
                 Else 'over limit
                     pProtocolDataBytes.PowerBurst2 = "FF"
                 End If
@@ -354,9 +355,10 @@ Public Class clsLegacy_Microreader_LMP
         If IsNumeric(Me.Textbox_TX_CommandMode_Power_toffLow_Timing.Text) Then
             ' Only 28 to 2044 is encoded. The value becomes four hex digits split into two bytes,
             ' and the LSB is placed before the MSB in the frame. Example: 300 gives "012C", so LSB
-            ' "2C" and MSB "01". Out-of-range values give "<>" and non-numeric values give "??".
+            ' "2C" and MSB "01", a fraction dropped. Out-of-range values give "<>" and non-numeric
+            ' values give "??".
             If Me.Textbox_TX_CommandMode_Power_toffLow_Timing.Text >= 28 And Me.Textbox_TX_CommandMode_Power_toffLow_Timing.Text <= 2044 Then
-                tempvar = Convert.ToString(Convert.ToUInt16(Me.Textbox_TX_CommandMode_Power_toffLow_Timing.Text), 16).PadLeft(4, "0").ToUpper
+                tempvar = Convert.ToString(Convert.ToUInt16(Fix(Me.Textbox_TX_CommandMode_Power_toffLow_Timing.Text)), 16).PadLeft(4, "0").ToUpper
                 pProtocolDataBytes.toffLowLSB = Mid(tempvar, 3, 2)
                 pProtocolDataBytes.toffLowMSB = Mid(tempvar, 1, 2)
             Else
@@ -372,7 +374,7 @@ Public Class clsLegacy_Microreader_LMP
         If IsNumeric(Me.Textbox_TX_CommandMode_Power_tonLow_Timing.Text) Then
             If Me.Textbox_TX_CommandMode_Power_tonLow_Timing.Text >= 28 And Me.Textbox_TX_CommandMode_Power_tonLow_Timing.Text <= 2044 Then
                 Dim tonLowvar As String
-                tonLowvar = Convert.ToString(Convert.ToUInt16(Me.Textbox_TX_CommandMode_Power_tonLow_Timing.Text), 16).PadLeft(4, "0").ToUpper
+                tonLowvar = Convert.ToString(Convert.ToUInt16(Fix(Me.Textbox_TX_CommandMode_Power_tonLow_Timing.Text)), 16).PadLeft(4, "0").ToUpper
                 pProtocolDataBytes.tonLowLSB = Mid(tonLowvar, 3, 2)
                 pProtocolDataBytes.tonLowMSB = Mid(tonLowvar, 1, 2)
             Else
@@ -388,7 +390,7 @@ Public Class clsLegacy_Microreader_LMP
 
         If IsNumeric(Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text) Then
             If Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text >= 28 And Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text <= 2044 Then
-                Hexvar = Convert.ToString(Convert.ToUInt16(Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text), 16).PadLeft(4, "0").ToUpper
+                Hexvar = Convert.ToString(Convert.ToUInt16(Fix(Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text)), 16).PadLeft(4, "0").ToUpper
                 pProtocolDataBytes.toffHighLSB = Mid(Hexvar, 3, 2)
                 pProtocolDataBytes.toffHighMSB = Mid(Hexvar, 1, 2)
             Else
@@ -404,7 +406,7 @@ Public Class clsLegacy_Microreader_LMP
         If IsNumeric(Me.Textbox_TX_CommandMode_Power_tonHigh_Timing.Text) Then
             If Me.Textbox_TX_CommandMode_Power_tonHigh_Timing.Text >= 28 And Me.Textbox_TX_CommandMode_Power_tonHigh_Timing.Text <= 2044 Then
                 Dim tonHighvar As String
-                tonHighvar = Convert.ToString(Convert.ToUInt16(Me.Textbox_TX_CommandMode_Power_tonHigh_Timing.Text), 16).PadLeft(4, "0").ToUpper
+                tonHighvar = Convert.ToString(Convert.ToUInt16(Fix(Me.Textbox_TX_CommandMode_Power_tonHigh_Timing.Text)), 16).PadLeft(4, "0").ToUpper
                 pProtocolDataBytes.tonHighLSB = Mid(tonHighvar, 3, 2)
                 pProtocolDataBytes.tonHighMSB = Mid(tonHighvar, 1, 2)
             Else

@@ -157,6 +157,7 @@ Public Class clsSerialUtil
             End If
         Else
             MsgBox("No valid COM Port selected!")
+            Return False
         End If
         Return True
     End Function
@@ -496,6 +497,9 @@ Public Class clsSerialUtil
                     Return False
                 End If
 
+            Else
+                MsgBox("Can not open COM Port!")
+                Return False
             End If
 
             Try
@@ -561,7 +565,7 @@ Public Class clsSerialUtil
             PortName = com_port
             ' Makes sure the key exists before the chosen port name is stored under the current
             ' user.
-            My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microreader_MRD2")
+            My.Computer.Registry.CurrentUser.CreateSubKey("Software\Microreader_MRD2").Close()
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microreader_MRD2", "Port", PortName)
         End If
     End Sub

@@ -61,8 +61,15 @@ Public Class ReaderConfigTests
         Dim Document As New XmlDocument
         Document.Load(Path)
         Document.SelectSingleNode("/MRD2_Status/Firmware_Version").InnerText = "10A"
+        ' The placeholders that stand for an answer of unexpected length.
+        Document.SelectSingleNode("/MRD2_Status/OKT_Pin_Timing").InnerText = "--"
+        Document.SelectSingleNode("/MRD2_Status/PWM_Timing").InnerText = New String("-"c, 16)
+        Document.SelectSingleNode("/MRD2_Status/BLC_HDXplus_Timing").InnerText = New String("-"c, 32)
+        Document.SelectSingleNode("/MRD2_Status/Duration_Power_Burst_1").InnerText = "----"
         Document.Save(Path)
-        Assert.StartsWith("Length Error" & vbCrLf & "Protocol Version:", Displayed(Path))
+        Dim Lines = Displayed(Path).Split({vbCrLf}, StringSplitOptions.None)
+        Assert.StartsWith("Protocol Version:", Lines(1))
+        Assert.Equal({"Length Error", "Length Error", "Length Error", "Length Error", "Length Error"}, {Lines(0), Lines(9), Lines(13), Lines(16), Lines(19)})
 
         Dim External = Document.SelectSingleNode("/MRD2_Status/External_RFM")
         External.ParentNode.RemoveChild(External)

@@ -84,6 +84,21 @@ Public Class SerialTests
         Click(Form.Button_Send)
         Assert.Equal("0102010A09", Form.TB_MR_RX_Data.Text)
         Assert.Equal("010A", Form.Setup_Mode1.TextBox_ReturnValues.Text)
+
+        ' No answer, and an answer too short for a frame, have no return values.
+        Dim Simulator = Global.Microreader.My.MyProject.Forms.Debug
+        Try
+            Form.TB_MR_TX_Data.Text = "0102830080"
+            Click(Form.Button_Send)
+            Assert.Equal("", Form.Setup_Mode1.TextBox_ReturnValues.Text)
+            Simulator.TextBox_ReaderSim_Table.Text = "0102830080 0101"
+            Simulator.RadioButton_ReaderSim_On.Checked = True
+            Click(Form.Button_Send)
+            Assert.Equal("", Form.Setup_Mode1.TextBox_ReturnValues.Text)
+        Finally
+            Simulator.RadioButton_ReaderSim_Off.Checked = True
+            Form.TB_MR_TX_Data.Text = Form.Setup_Mode1.ProtocolString
+        End Try
     End Sub
 
     <Fact>
@@ -97,6 +112,10 @@ Public Class SerialTests
         Assert.Equal("0102010A09" & vbCrLf, Form.TB_Reader_RX.Text)
         Click(Form.Button_Reader_Clear)
         Assert.Equal("", Form.TB_Reader_RX.Text)
+
+        Form.TB_Reader_Command.Text = "0100830X"
+        Assert.Equal({"TX Data must be hex digits, at most 101 bytes."}, MessagesOf(Sub() Click(Form.Button_Reader_Send)))
+        Assert.Equal("", Form.TB_Reader_RX.Text)
     End Sub
 
     <Fact>
@@ -108,6 +127,11 @@ Public Class SerialTests
         Click(Form.Button_TabPage_Script_Clear_Out)
         Click(Form.Button_TabPage_Script_Clear_In)
         Assert.Equal("", Form.TB_Script_Out.Text & Form.TB_Script_In.Text)
+
+        ' A line that is no hex frame stops the script.
+        Form.TB_Script_In.Text = "0102830081" & vbCrLf & "01 02 83 01 80" & vbCrLf & "0102830180"
+        Assert.Equal({"TX Data must be hex digits, at most 101 bytes."}, MessagesOf(Sub() Click(Form.Button_TabPage_Script_Execute)))
+        Assert.Equal({"0102010A09", ""}, Form.TB_Script_Out.Lines)
     End Sub
 
     ''' <summary>
@@ -128,6 +152,10 @@ Public Class SerialTests
         Form.ComboBox_EMV_SelectCommand.SelectedItem = "Charge only read"
         Assert.Equal("0102083238", Form.TB_EMV_Reader_Command.Text)
         Form.CheckBox_EMV_FirstResponseReference.Checked = True
+        Form.TB_EMV_Reader_Command.Text = "0102O83238"
+        Assert.Equal({"TX Data must be hex digits, at most 101 bytes."}, MessagesOf(Sub() Click(Form.Button_EMV_Reader_Send)))
+        Assert.Equal("", Form.TB_EMV_LoopCount.Text)
+        Form.TB_EMV_Reader_Command.Text = "0102083238"
         Click(Form.Button_EMV_Reader_Send)
         Assert.StartsWith("010B1C", Form.TB_EMV_Reader_RX.Text)
         Assert.Equal(Form.TB_EMV_Reader_RX.Text, Form.TB_EMV_Reader_RX_Reference.Text)
@@ -161,6 +189,13 @@ Public Class SerialTests
         Assert.Equal("", Form.TB_Tab_RX_Status.Text)
         Form.Legacy_Microreader_LMP1.UpdateProtocol = True
 
+        ' An empty timing box puts "??" in the frame, which is not sent.
+        Form.Legacy_Microreader_LMP1.Textbox_TX_CommandMode_Power_Burst_1_Timing.Text = ""
+        Form.TB_MR_RX_Data.Clear()
+        Assert.Equal({"TX Data must be hex digits, at most 101 bytes."}, MessagesOf(Sub() Click(Form.Button_Send)))
+        Assert.Equal("", Form.TB_MR_RX_Data.Text)
+        Form.Legacy_Microreader_LMP1.Textbox_TX_CommandMode_Power_Burst_1_Timing.Text = "50"
+
         Dim CheckBCC = GetType(Global.Microreader.Microreader).GetMethod("CheckBCC", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Assert.Equal({"Reader Response BCC Error."}, MessagesOf(Sub() CheckBCC.Invoke(Form, {"0102010A08"})))
         Assert.Empty(MessagesOf(Sub() CheckBCC.Invoke(Form, {"0102010A09"})))
@@ -184,6 +219,11 @@ Public Class SerialTests
             Assert.Equal("BCC Error", Display.Indicator_BCC.Text)
             Assert.Equal("3412CDAB78563412", Display.TextBox_Data2.Text)
             Assert.Equal(Drawing.Color.Tomato, Display.TextBox_RX_from_Reader.BackColor)
+
+            ' Low bit frequency and raw data, cut short after one frequency byte.
+            Simulator.TextBox_ReaderSim_Table.Text = "010380000083 010300900596"
+            Click(Form.Button_Send)
+            Assert.Equal("Length Byte Error", Display.Indicator_LengthByte.Text)
         Finally
             Simulator.RadioButton_ReaderSim_Off.Checked = True
         End Try
@@ -196,6 +236,13 @@ Public Class SerialTests
         Assert.True(clsSerialUtil.Port.IsOpen)
         Form.CloseCOMPortToolStripMenuItem.PerformClick()
         Assert.False(clsSerialUtil.Port.IsOpen)
+        ' A port that cannot be opened is no frame read.
+        clsSerialUtil.Port.PortName = "COM9"
+        Try
+            Assert.Contains("Can not open COM Port!", MessagesOf(Sub() Assert.False(Form.SerialUtil.Receive_Bin_COM(New Byte(100) {}))))
+        Finally
+            clsSerialUtil.Port.PortName = "COM1"
+        End Try
         Click(Form.Button_Send)
         Form.ExitToolStripMenuItem.PerformClick()
         Assert.False(clsSerialUtil.Port.IsOpen)

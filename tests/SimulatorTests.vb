@@ -57,6 +57,13 @@ Public Class SimulatorTests
         Assert.Equal("Data 32 Bits", Display.Help_Data1.Text)
         Assert.Equal("AABBCCDD", Display.TextBox_Data1.Text)
         Assert.Equal("BCC Ok", Display.Indicator_BCC.Text)
+
+        ' A low bit frequency reply cut short, then raw data without the low bit frequency flag.
+        Display.ResponseString = "010300900596"
+        Assert.Equal("Length Byte Error", Display.Indicator_LengthByte.Text)
+        Display.ResponseString = "01060080AABBCCDD86"
+        Assert.Equal("Raw Data", Display.TextBox_SelectionStatus.Text)
+        Assert.Equal("AABBCCDD", Display.TextBox_Data1.Text)
     End Sub
 
 End Class
