@@ -181,9 +181,9 @@ Partial Public Class Microreader
 
         ReDim rx_packet(100)
 
-        ' The buffer holds 101 bytes, so at most 202 hex digits; "??" or "<>" from a composer box
-        ' is not sent.
-        If Not IsHexStr(TB_MR_TX_Data.Text) Or Len(TB_MR_TX_Data.Text) > 202 Then
+        ' The buffer holds 101 bytes, so at most 101 whole hex pairs; "??" or "<>" from a
+        ' composer box is not sent.
+        If Not IsHexStr(Mid(TB_MR_TX_Data.Text, 1, Len(TB_MR_TX_Data.Text) - Len(TB_MR_TX_Data.Text) Mod 2)) Or Len(TB_MR_TX_Data.Text) \ 2 > 101 Then
             MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
             Exit Sub
         End If

@@ -61,8 +61,8 @@ Partial Public Class Microreader
         TB_Reader_TX.Text = CommandString
 
         ' Hex pairs are packed into bytes from index 0. The buffer holds 101 bytes (indices 0 to
-        ' 100), so at most 202 hex digits.
-        If Not IsHexStr(CommandString) Or Len(CommandString) > 202 Then
+        ' 100), so at most 101 whole hex pairs.
+        If Not IsHexStr(Mid(CommandString, 1, Len(CommandString) - Len(CommandString) Mod 2)) Or Len(CommandString) \ 2 > 101 Then
             MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
             Exit Sub
         End If
