@@ -183,7 +183,7 @@ Partial Public Class Microreader
 
         ' The buffer holds 101 bytes, so at most 101 whole hex pairs; "??" or "<>" from a
         ' composer box is not sent.
-        If Not IsHexStr(Mid(TB_MR_TX_Data.Text, 1, Len(TB_MR_TX_Data.Text) - Len(TB_MR_TX_Data.Text) Mod 2)) Or Len(TB_MR_TX_Data.Text) \ 2 > 101 Then
+        If Not IsHexFrame(TB_MR_TX_Data.Text) Then
             MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
             Exit Sub
         End If

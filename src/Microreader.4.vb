@@ -62,7 +62,7 @@ Partial Public Class Microreader
 
         ' Hex pairs are packed into bytes from index 0. The buffer holds 101 bytes (indices 0 to
         ' 100), so at most 101 whole hex pairs.
-        If Not IsHexStr(Mid(CommandString, 1, Len(CommandString) - Len(CommandString) Mod 2)) Or Len(CommandString) \ 2 > 101 Then
+        If Not IsHexFrame(CommandString) Then
             MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
             Exit Sub
         End If

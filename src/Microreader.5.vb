@@ -556,7 +556,7 @@ Partial Public Class Microreader
                     ' Each pair of hex characters becomes one byte, and a trailing odd character
                     ' is ignored. Result holds 101 bytes, so a line can carry at most 202 hex
                     ' characters; any other line stops the script with a message.
-                    If Not IsHexStr(Mid(strLine, 1, Len(strLine) - Len(strLine) Mod 2)) Or Len(strLine) \ 2 > 101 Then
+                    If Not IsHexFrame(strLine) Then
                         MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
                         Exit Sub
                     End If
@@ -670,7 +670,7 @@ Partial Public Class Microreader
 
             ' Same hex parsing as the script. An empty or one-character command leaves Result all
             ' zeros.
-            If Not IsHexStr(Mid(Tmp_CMD, 1, Len(Tmp_CMD) - Len(Tmp_CMD) Mod 2)) Or Len(Tmp_CMD) \ 2 > 101 Then
+            If Not IsHexFrame(Tmp_CMD) Then
                 MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
                 Exit Sub
             End If

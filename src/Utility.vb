@@ -17,6 +17,13 @@ Friend Module Utility
         Next
         IsHexStr = True
     End Function
+    ''' <summary>
+    ''' True when a typed frame can be sent from a 101-byte buffer: its whole pairs, at most 101,
+    ''' are hex digits. An odd trailing character is not sent, so it is not checked.
+    ''' </summary>
+    Public Function IsHexFrame(ByVal Frame As String) As Boolean
+        Return IsHexStr(Mid(Frame, 1, Len(Frame) - Len(Frame) Mod 2)) And Len(Frame) \ 2 <= 101
+    End Function
     Public Function HexToDec(ByVal HexValue As String) As Long
         ' When a conversion fails, itemp stays 0 and 0 is returned.
         On Error Resume Next
