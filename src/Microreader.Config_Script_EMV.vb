@@ -270,7 +270,7 @@ Partial Public Class Microreader
 
         ' Clear and DoEvents let the emptied box repaint before the dialog opens and parsing
         ' starts.
-        TabPage__Reader_Config.Clear()
+        TB_Reader_Config.Clear()
         Application.DoEvents()
 
         Dim mDoc As New XmlDocument
@@ -304,61 +304,61 @@ Partial Public Class Microreader
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Firmware_Version").InnerText
         Reader_Status.GenStr_Firmware_Version(Answer, Protocoll)
         ' The first field replaces the box's text; every later field appends to it.
-        TabPage__Reader_Config.Text = Protocoll & vbCrLf
+        TB_Reader_Config.Text = Protocoll & vbCrLf
 
         '--------------------------
         ' Protocol Version
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Protocol_Version").InnerText
         Reader_Status.GenStr_Protocol_Version(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
 
         '--------------------------
         ' Hardware Typ
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Hardware_Type").InnerText
         Reader_Status.GenStr_HW_Type(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
 
         '--------------------------
         ' Build Date/Time 
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Build_Date_Time").InnerText
         Reader_Status.GenStr_Build_DateTime(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' Serial Number
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Serial_Number").InnerText
         Reader_Status.GenStr_Serialnumber(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' Serial Port Speed
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Serial_Port_Speed").InnerText
         Reader_Status.GenStr_Serial_Port_Speed(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' OKT Pin Timing
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/OKT_Pin_Timing").InnerText
         Reader_Status.GenStr_OKT_Signal_Timing(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' STAT Pin Timing 
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/STAT_Pin_Mode").InnerText
         Reader_Status.GenStr_STAT_Signal_Mode(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' PWM Timing
@@ -367,138 +367,138 @@ Partial Public Class Microreader
         ' PreserveWhitespace is off by default, so indentation between the child elements is
         ' dropped and InnerText is exactly the four joined fields.
         Reader_Status.GenStr_PWM_Timing(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
 
         '--------------------------
         ' PWM RW Timing
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/PWM_RW_Timing").InnerText
         Reader_Status.GenStr_PWM_RW_Timing(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
 
         '--------------------------
         ' PPM Timing
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/PPM_Timing").InnerText
         Reader_Status.GenStr_PPM_Timing(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
 
         '--------------------------
         ' BLC_HDXplus Timing
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/BLC_HDXplus_Timing").InnerText
         Reader_Status.GenStr_BLC_HDXplus_Timing(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
 
         '--------------------------
         ' BLC_Auto Timing
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/BLC_Auto_Timing").InnerText
         Reader_Status.GenStr_BLC_Auto_Timing(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' Power Burst 1 Duration
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Duration_Power_Burst_1").InnerText
         Reader_Status.GenStr_Duration_Powerburst1(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
         '--------------------------
         ' Power Burst 2 Duration
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Duration_Power_Burst_2").InnerText
         Reader_Status.GenStr_Duration_Powerburst2(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' Downlink CRC HDXplus
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Downlink_CRC_HDXplus").InnerText
         Reader_Status.GenStr_Downlink_CRC_HDXplus(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
 
         '--------------------------
         ' Uplink CRC HDXplus
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Uplink_CRC_HDXplus").InnerText
         Reader_Status.GenStr_Uplink_CRC_HDXplus(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' Check RW Data CRC
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Check_RW_DataCRC").InnerText
         Reader_Status.GenStr_Check_RW_DataCRC_ECM(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
         '--------------------------
         ' Check MPT Data BCC
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Check_MPT_DataBCC").InnerText
         Reader_Status.GenStr_Check_MPT_DataBCC_ECM(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' BLC Auto SOF Pattern
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/BLC_Auto_SOF_Pattern").InnerText
         Reader_Status.GenStr_BLC_Auto_SOF_Pattern(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' Status_SIG_IN0
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Status_SIG_IN0").InnerText
         Reader_Status.GenStr_Status_SIG_IN0(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
         '--------------------------
         ' Status_SIG_IN1
         '-------------------------- 
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Status_SIG_IN1").InnerText
         Reader_Status.GenStr_Status_SIG_IN1(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' Status_SIG_OUT0
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Status_SIG_OUT0").InnerText
         Reader_Status.GenStr_Status_SIG_OUT0(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
         '--------------------------
         ' Status_SIG_OUT1
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Status_SIG_OUT1").InnerText
         Reader_Status.GenStr_Status_SIG_OUT1(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' BSP send Low Bit Frequency
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/BSP_send_LowBitFreq").InnerText
         Reader_Status.GenStr_BSP_send_LowBitFreq(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' Demodulation Treshold 
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/Demodulation_Threshold").InnerText
         Reader_Status.GenStr_Demodulation_Threshold(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
-        TabPage__Reader_Config.Text += vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += vbCrLf
 
         '--------------------------
         ' External RFM 
         '--------------------------
         Answer = mDoc.SelectSingleNode("/MRD2_Status/External_RFM").InnerText
         Reader_Status.GenStr_External_RFM(Answer, Protocoll)
-        TabPage__Reader_Config.Text += Protocoll & vbCrLf
+        TB_Reader_Config.Text += Protocoll & vbCrLf
 
     End Sub
 

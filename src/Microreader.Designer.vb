@@ -15,7 +15,7 @@ Partial Class Microreader
         Me.ReaderSimulatorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.CloseCOMPortToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.AboutToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.Button_EMV_Reader_Clear = New System.Windows.Forms.TabControl
+        Me.TabControl_Main = New System.Windows.Forms.TabControl
         Me.TabPage_TX_Protocol = New System.Windows.Forms.TabPage
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
         Me.Button_Determine_C_Trim_Value = New System.Windows.Forms.Button
@@ -89,7 +89,7 @@ Partial Class Microreader
         Me.Label7 = New System.Windows.Forms.Label
         Me.Button_Write_Reader_Status_to_XML = New System.Windows.Forms.Button
         Me.Button_Get_Reader_Status = New System.Windows.Forms.Button
-        Me.TabPage__Reader_Config = New System.Windows.Forms.TextBox
+        Me.TB_Reader_Config = New System.Windows.Forms.TextBox
         Me.TabPage1_EMV = New System.Windows.Forms.TabPage
         Me.Label17 = New System.Windows.Forms.Label
         Me.ComboBox_EMV_SelectCommand = New System.Windows.Forms.ComboBox
@@ -118,7 +118,7 @@ Partial Class Microreader
         Me.Easy_Code_Mode1 = New clsEasy_Code_Mode
         Me.Setup_Mode1 = New clsSetup_Mode
         Me.MenuStrip1.SuspendLayout()
-        Me.Button_EMV_Reader_Clear.SuspendLayout()
+        Me.TabControl_Main.SuspendLayout()
         Me.TabPage_TX_Protocol.SuspendLayout()
         Me.GroupBox2.SuspendLayout()
         Me.GroupBox_Low_Bit_Frequency.SuspendLayout()
@@ -195,18 +195,18 @@ Partial Class Microreader
         Me.AboutToolStripMenuItem.Size = New System.Drawing.Size(52, 20)
         Me.AboutToolStripMenuItem.Text = "About"
         '
-        'Button_EMV_Reader_Clear
+        'TabControl_Main
         '
-        Me.Button_EMV_Reader_Clear.Controls.Add(Me.TabPage_TX_Protocol)
-        Me.Button_EMV_Reader_Clear.Controls.Add(Me.TabPage_Reader_Debug)
-        Me.Button_EMV_Reader_Clear.Controls.Add(Me.TabPage_Script)
-        Me.Button_EMV_Reader_Clear.Controls.Add(Me.TabPage_Reader_Status)
-        Me.Button_EMV_Reader_Clear.Controls.Add(Me.TabPage1_EMV)
-        Me.Button_EMV_Reader_Clear.Location = New System.Drawing.Point(0, 27)
-        Me.Button_EMV_Reader_Clear.Name = "Button_EMV_Reader_Clear"
-        Me.Button_EMV_Reader_Clear.SelectedIndex = 0
-        Me.Button_EMV_Reader_Clear.Size = New System.Drawing.Size(1016, 741)
-        Me.Button_EMV_Reader_Clear.TabIndex = 2
+        Me.TabControl_Main.Controls.Add(Me.TabPage_TX_Protocol)
+        Me.TabControl_Main.Controls.Add(Me.TabPage_Reader_Debug)
+        Me.TabControl_Main.Controls.Add(Me.TabPage_Script)
+        Me.TabControl_Main.Controls.Add(Me.TabPage_Reader_Status)
+        Me.TabControl_Main.Controls.Add(Me.TabPage1_EMV)
+        Me.TabControl_Main.Location = New System.Drawing.Point(0, 27)
+        Me.TabControl_Main.Name = "TabControl_Main"
+        Me.TabControl_Main.SelectedIndex = 0
+        Me.TabControl_Main.Size = New System.Drawing.Size(1016, 741)
+        Me.TabControl_Main.TabIndex = 2
         '
         'TabPage_TX_Protocol
         '
@@ -829,7 +829,7 @@ Partial Class Microreader
         '
         Me.TabPage_Reader_Status.Controls.Add(Me.GroupBox4)
         Me.TabPage_Reader_Status.Controls.Add(Me.GroupBox3)
-        Me.TabPage_Reader_Status.Controls.Add(Me.TabPage__Reader_Config)
+        Me.TabPage_Reader_Status.Controls.Add(Me.TB_Reader_Config)
         Me.TabPage_Reader_Status.Location = New System.Drawing.Point(4, 22)
         Me.TabPage_Reader_Status.Name = "TabPage_Reader_Status"
         Me.TabPage_Reader_Status.Padding = New System.Windows.Forms.Padding(3)
@@ -935,14 +935,14 @@ Partial Class Microreader
         Me.Button_Get_Reader_Status.Text = "Get"
         Me.Button_Get_Reader_Status.UseVisualStyleBackColor = True
         '
-        'TabPage__Reader_Config
+        'TB_Reader_Config
         '
-        Me.TabPage__Reader_Config.Location = New System.Drawing.Point(26, 16)
-        Me.TabPage__Reader_Config.Multiline = True
-        Me.TabPage__Reader_Config.Name = "TabPage__Reader_Config"
-        Me.TabPage__Reader_Config.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.TabPage__Reader_Config.Size = New System.Drawing.Size(731, 617)
-        Me.TabPage__Reader_Config.TabIndex = 1
+        Me.TB_Reader_Config.Location = New System.Drawing.Point(26, 16)
+        Me.TB_Reader_Config.Multiline = True
+        Me.TB_Reader_Config.Name = "TB_Reader_Config"
+        Me.TB_Reader_Config.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.TB_Reader_Config.Size = New System.Drawing.Size(731, 617)
+        Me.TB_Reader_Config.TabIndex = 1
         '
         'TabPage1_EMV
         '
@@ -1195,14 +1195,14 @@ Partial Class Microreader
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1016, 766)
-        Me.Controls.Add(Me.Button_EMV_Reader_Clear)
+        Me.Controls.Add(Me.TabControl_Main)
         Me.Controls.Add(Me.MenuStrip1)
         Me.MainMenuStrip = Me.MenuStrip1
         Me.Name = "Microreader"
         Me.Text = "Mircoreader MRD2 Binary Protocol Debugger"
         Me.MenuStrip1.ResumeLayout(False)
         Me.MenuStrip1.PerformLayout()
-        Me.Button_EMV_Reader_Clear.ResumeLayout(False)
+        Me.TabControl_Main.ResumeLayout(False)
         Me.TabPage_TX_Protocol.ResumeLayout(False)
         Me.GroupBox2.ResumeLayout(False)
         Me.GroupBox2.PerformLayout()

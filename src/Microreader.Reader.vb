@@ -174,7 +174,7 @@ Partial Public Class Microreader
         Dim StringToSend As String = ""
         Dim RXString As String = ""
 
-        TabPage__Reader_Config.Clear()
+        TB_Reader_Config.Clear()
 
         Application.DoEvents()
 
@@ -186,119 +186,119 @@ Partial Public Class Microreader
             ' This first assignment replaces the text; every later line appends. The order of
             ' calls below is the order of lines in the listing, and the empty lines separate
             ' groups.
-            TabPage__Reader_Config.Text = StringToSend & vbCrLf
+            TB_Reader_Config.Text = StringToSend & vbCrLf
             Get_Protocol_Version(RXString)
             GenStr_Protocol_Version(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
             Get_HW_Type(RXString)
             GenStr_HW_Type(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
             Get_Build_DateTime(RXString)
             GenStr_Build_DateTime(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
             Get_Serialnumber(RXString)
             GenStr_Serialnumber(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Serial_Port_Speed(RXString)
             GenStr_Serial_Port_Speed(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_OKT_Signal_Timing(RXString)
             GenStr_OKT_Signal_Timing(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_STAT_Signal_Mode(RXString)
             GenStr_STAT_Signal_Mode(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_PWM_Timing(RXString)
             GenStr_PWM_Timing(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
 
             Get_PWM_RW_Timing(RXString)
             GenStr_PWM_RW_Timing(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
 
             Get_PPM_Timing(RXString)
             GenStr_PPM_Timing(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
 
             Get_BLC_HDXplus_Timing(RXString)
             GenStr_BLC_HDXplus_Timing(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
 
             Get_BLC_Auto_Timing(RXString)
             GenStr_BLC_Auto_Timing(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Duration_Powerburst1(RXString)
             GenStr_Duration_Powerburst1(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
             Get_Duration_Powerburst2(RXString)
             GenStr_Duration_Powerburst2(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Downlink_CRC_HDXplus(RXString)
             GenStr_Downlink_CRC_HDXplus(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
             Get_Uplink_CRC_HDXplus(RXString)
             GenStr_Uplink_CRC_HDXplus(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Check_RW_DataCRC_ECM(RXString)
             GenStr_Check_RW_DataCRC_ECM(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
             Get_Check_MPT_DataBCC_ECM(RXString)
             GenStr_Check_MPT_DataBCC_ECM(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_BLC_Auto_SOF_Pattern(RXString)
             GenStr_BLC_Auto_SOF_Pattern(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Status_SIG_IN0(RXString)
             GenStr_Status_SIG_IN0(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
             Get_Status_SIG_IN1(RXString)
             GenStr_Status_SIG_IN1(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Status_SIG_OUT0(RXString)
             GenStr_Status_SIG_OUT0(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
             Get_Status_SIG_OUT1(RXString)
             GenStr_Status_SIG_OUT1(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_BSP_send_LowBitFreq(RXString)
             GenStr_BSP_send_LowBitFreq(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Demodulation_Threshold(RXString)
             GenStr_Demodulation_Threshold(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_External_RFM(RXString)
             GenStr_External_RFM(RXString, StringToSend)
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & StringToSend & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
 
         Else
-            TabPage__Reader_Config.Text = TabPage__Reader_Config.Text & "Reader Communication Error" & vbCrLf
+            TB_Reader_Config.Text = TB_Reader_Config.Text & "Reader Communication Error" & vbCrLf
         End If
 
     End Sub

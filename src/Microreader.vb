@@ -15,7 +15,7 @@ Partial Public Class Microreader
     Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents COMPortToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents Button_EMV_Reader_Clear As System.Windows.Forms.TabControl
+    Friend WithEvents TabControl_Main As System.Windows.Forms.TabControl
     Friend WithEvents TabPage_TX_Protocol As System.Windows.Forms.TabPage
     Friend WithEvents TB_MR_TX_Data As System.Windows.Forms.TextBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
@@ -48,7 +48,7 @@ Partial Public Class Microreader
     Friend WithEvents Bit_Sequence_BSP1 As Global.Microreader.clsBit_Sequence_BSP
     Friend WithEvents TabPage_Reader_Status As System.Windows.Forms.TabPage
     Friend WithEvents Button_Get_Reader_Status As System.Windows.Forms.Button
-    Friend WithEvents TabPage__Reader_Config As System.Windows.Forms.TextBox
+    Friend WithEvents TB_Reader_Config As System.Windows.Forms.TextBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents TB_MR_RX_Data As System.Windows.Forms.TextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label

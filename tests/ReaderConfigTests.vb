@@ -8,7 +8,7 @@ Public Class ReaderConfigTests
     Private Shared Function Listing() As String
         Dim Form = MainForm()
         Click(Form.Button_Get_Reader_Status)
-        Return Form.TabPage__Reader_Config.Text
+        Return Form.TB_Reader_Config.Text
     End Function
 
     ''' <summary>
@@ -24,7 +24,7 @@ Public Class ReaderConfigTests
     Private Shared Function Displayed(ByVal Path As String) As String
         Dim Form = MainForm()
         ChooseFile(Form.OpenFileDialog1, Path, Sub() Click(Form.Button_Read_Reader_Status_from_XML))
-        Return Form.TabPage__Reader_Config.Text
+        Return Form.TB_Reader_Config.Text
     End Function
 
     <Fact>
@@ -75,7 +75,7 @@ Public Class ReaderConfigTests
         External.ParentNode.RemoveChild(External)
         Document.Save(Path)
         Assert.Throws(Of NullReferenceException)(Sub() Displayed(Path))
-        Assert.EndsWith("Demod. Threshold Mode:   " & vbTab & "Automatic" & vbCrLf & vbCrLf, MainForm().TabPage__Reader_Config.Text)
+        Assert.EndsWith("Demod. Threshold Mode:   " & vbTab & "Automatic" & vbCrLf & vbCrLf, MainForm().TB_Reader_Config.Text)
     End Sub
 
     <Fact>
