@@ -152,7 +152,7 @@ Partial Public Class Microreader
             Case ProtocolType.LegacyMR
                 ProtocolBytes = Legacy_Microreader_LMP1.ProtocolBytes
             Case ProtocolType.BitSequence
-                ProtocolBytes = Bit_Sequence_BSP1.LMProtocolBytes
+                ProtocolBytes = Bit_Sequence_BSP1.ProtocolBytes
             Case ProtocolType.EasyCodeMode
                 ProtocolBytes = Easy_Code_Mode1.ProtocolBytes
             Case ProtocolType.SetupMode

@@ -455,8 +455,8 @@ Friend Module Utility
             CrcWordHex(12) = CrcWordHex(13)
             CrcWordHex(13) = CrcWordHex(14)
             CrcWordHex(14) = CrcWordHex(15)
-            CrcWordHex(15) = sAnd(Mid(Bit_field, Len(Bit_field) - i + 1, 1), CrcWordHex(0))
-            Temp_00 = sAnd(Temp_00, CrcWordHex(15))
+            CrcWordHex(15) = sXor(Mid(Bit_field, Len(Bit_field) - i + 1, 1), CrcWordHex(0))
+            Temp_00 = sXor(Temp_00, CrcWordHex(15))
             Hilf = CrcWordHex(4)
             CrcWordHex(4) = CrcWordHex(5)
             CrcWordHex(5) = CrcWordHex(6)
@@ -465,7 +465,7 @@ Friend Module Utility
             CrcWordHex(8) = CrcWordHex(9)
             CrcWordHex(9) = CrcWordHex(10)
             CrcWordHex(10) = Temp_00
-            Temp_00 = sAnd(Hilf, CrcWordHex(15))
+            Temp_00 = sXor(Hilf, CrcWordHex(15))
             CrcWordHex(0) = CrcWordHex(1)
             CrcWordHex(1) = CrcWordHex(2)
             CrcWordHex(2) = CrcWordHex(3)
@@ -520,8 +520,8 @@ Friend Module Utility
             CrcWordHex(12) = CrcWordHex(13)
             CrcWordHex(13) = CrcWordHex(14)
             CrcWordHex(14) = CrcWordHex(15)
-            CrcWordHex(15) = sAnd(Mid(Bit_field, Len(Bit_field) - i + 1, 1), CrcWordHex(0))
-            Temp_00 = sAnd(Temp_00, CrcWordHex(15))
+            CrcWordHex(15) = sXor(Mid(Bit_field, Len(Bit_field) - i + 1, 1), CrcWordHex(0))
+            Temp_00 = sXor(Temp_00, CrcWordHex(15))
             Hilf = CrcWordHex(4)
             CrcWordHex(4) = CrcWordHex(5)
             CrcWordHex(5) = CrcWordHex(6)
@@ -530,7 +530,7 @@ Friend Module Utility
             CrcWordHex(8) = CrcWordHex(9)
             CrcWordHex(9) = CrcWordHex(10)
             CrcWordHex(10) = Temp_00
-            Temp_00 = sAnd(Hilf, CrcWordHex(15))
+            Temp_00 = sXor(Hilf, CrcWordHex(15))
             CrcWordHex(0) = CrcWordHex(1)
             CrcWordHex(1) = CrcWordHex(2)
             CrcWordHex(2) = CrcWordHex(3)
@@ -555,11 +555,11 @@ Friend Module Utility
     ''' Returns "1" when exactly one argument is "1", an exclusive or. Anything other than "1"
     ''' counts as 0.
     ''' </summary>
-    Public Function sAnd(ByVal s1 As String, ByVal s2 As String) As String
+    Public Function sXor(ByVal s1 As String, ByVal s2 As String) As String
         If (s1 = "1") Xor (s2 = "1") Then
-            sAnd = "1"
+            sXor = "1"
         Else
-            sAnd = "0"
+            sXor = "0"
         End If
     End Function
 
@@ -569,20 +569,20 @@ Friend Module Utility
     ''' </summary>
     Public Function IsHex(ByVal Value As String)
         Dim i As Integer
-        Dim bIsValidHex As Boolean = False
         Dim bIsValidDec As Boolean = False
+        Dim bIsValidHexLower As Boolean = False
         Dim bIsValidHexAbc As Boolean = False
         For i = 1 To Len(Value)
             Select Case Mid$(Value, i, 1)
                 Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9"
-                    bIsValidHex = True
+                    bIsValidDec = True
                 Case "A", "B", "C", "D", "E", "F"
                     bIsValidHexAbc = True
                 Case "a", "b", "c", "d", "e", "f"
-                    bIsValidDec = True
+                    bIsValidHexLower = True
             End Select
         Next i
-        IsHex = bIsValidHex Or bIsValidHexAbc Or bIsValidDec
+        IsHex = bIsValidDec Or bIsValidHexAbc Or bIsValidHexLower
     End Function
     ''' <summary>
     ''' Value is six bits, most significant first. Fewer than six characters give 0 and therefore

@@ -6,7 +6,7 @@ Public Class clsBit_Sequence_BSP
     Public Event BitSequence_Changed()
 
     Private pProtocolDataBytes As structProtocolData
-    Public ReadOnly Property LMProtocolBytes() As structProtocolData
+    Public ReadOnly Property ProtocolBytes() As structProtocolData
         Get
             Return pProtocolDataBytes
         End Get
@@ -77,7 +77,7 @@ Public Class clsBit_Sequence_BSP
 
     End Sub
 
-    Private Sub BuildpProtocolString()
+    Private Sub BuildProtocolString()
         pProtocolString = pProtocolDataBytes.Start _
             & pProtocolDataBytes.CmdLength _
             & pProtocolDataBytes.CmdField1 _
@@ -136,7 +136,7 @@ Public Class clsBit_Sequence_BSP
         Me.Build_Command_Field_1()
         Me.Build_Command_Field_2()
         Me.Build_Command_Field_3()
-        Me.BuildpProtocolString()
+        Me.BuildProtocolString()
     End Sub
 
     Private Sub ClearProtocolData()
@@ -471,7 +471,7 @@ Public Class clsBit_Sequence_BSP
         End If
     End Sub
 
-    Private Sub ComboBox_TX_CommandMode_Cmd_Field_3_Bit3to6_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox_Cmd_Field_2_DownlinkTiming.SelectedIndexChanged
+    Private Sub ComboBox_Cmd_Field_2_DownlinkTiming_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox_Cmd_Field_2_DownlinkTiming.SelectedIndexChanged
         GenerateProtocolData()
     End Sub
 
