@@ -525,8 +525,8 @@ Partial Public Class Microreader
         Dim strCommand As String
         Dim intDelayTime As Integer
         Dim Answer As String = ""
-        Dim Result(100) As Byte
-        Dim tmparray(100) As Byte
+        Dim ByteArray_TX(100) As Byte
+        Dim ByteArray_RX(100) As Byte
 
         '---------------------------------------------------
         Dim Lines() As String = TB_Script_In.Lines
@@ -554,35 +554,35 @@ Partial Public Class Microreader
                 If Len(strLine) >= 2 Then
 
                     ' Each pair of hex characters becomes one byte, and a trailing odd character
-                    ' is ignored. Result holds 101 bytes, so a line can carry at most 202 hex
-                    ' characters; any other line stops the script with a message.
+                    ' is ignored. ByteArray_TX holds 101 bytes, so a line can carry at most 202
+                    ' hex characters; any other line stops the script with a message.
                     If Not IsHexFrame(strLine) Then
                         MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
                         Exit Sub
                     End If
                     For i = 0 To Len(strLine) - 2 Step 2
                         ' i is always even, so i / 2 is a whole number.
-                        Result(i / 2) = CLng("&H" & Mid(strLine, i + 1, 2))
+                        ByteArray_TX(i / 2) = CLng("&H" & Mid(strLine, i + 1, 2))
                         Counter = i / 2 + 1
                     Next i
 
-                    If SerialUtil.Send_Receive_Bin_COM_Script(Result, Counter, 100, tmparray) = False Then
+                    If SerialUtil.Send_Receive_Bin_COM_Script(ByteArray_TX, Counter, 100, ByteArray_RX) = False Then
                         TB_Script_Out.Text += "RX error" & vbCrLf
                         ' Scroll to the end of the text box. 
                         TB_Script_Out.SelectionStart = Len(TB_Script_Out.Text)
                         TB_Script_Out.ScrollToCaret()
                     Else
                         'Read response
-                        If tmparray(0) = 1 Then
+                        If ByteArray_RX(0) = 1 Then
                             'Answer
                             Answer = ""
-                            ' Dumps tmparray(1) + 3 bytes. For example, a length byte of 2 gives
-                            ' bytes 0 to 4, which is ten hex characters.
-                            For j = 0 To tmparray(1) + 2 'bytelength is at pos 1
+                            ' Dumps ByteArray_RX(1) + 3 bytes. For example, a length byte of 2
+                            ' gives bytes 0 to 4, which is ten hex characters.
+                            For j = 0 To ByteArray_RX(1) + 2 'bytelength is at pos 1
                                 ' Convert.ToString(b, 16) gives lowercase with no leading zero, so
                                 ' 10 becomes "a". Padding and ToUpper make it "0A", matching the
                                 ' hex form used in the script and the reference box.
-                                Answer += Convert.ToString(tmparray(j), 16).PadLeft(2, "0"c).ToUpper()
+                                Answer += Convert.ToString(ByteArray_RX(j), 16).PadLeft(2, "0"c).ToUpper()
                             Next j
 
                             TB_Script_Out.Text += Answer & vbCrLf
@@ -638,8 +638,8 @@ Partial Public Class Microreader
     Private Sub Button_EMV_Reader_Send_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_EMV_Reader_Send.Click
         Dim i, j, Error_Counter, Loop_Counter As Integer
         Dim Answer As String = ""
-        Dim Result(100) As Byte
-        Dim tmparray(100) As Byte
+        Dim ByteArray_TX(100) As Byte
+        Dim ByteArray_RX(100) As Byte
         Dim Single_Start_Time As Date
 
         ' Counters restart at zero for every new run.
@@ -666,16 +666,16 @@ Partial Public Class Microreader
             Loop
 
             'Read selected command
-            Dim Tmp_CMD As String = TB_EMV_Reader_Command.Text
+            Dim CommandString As String = TB_EMV_Reader_Command.Text
 
-            ' Same hex parsing as the script. An empty or one-character command leaves Result all
-            ' zeros.
-            If Not IsHexFrame(Tmp_CMD) Then
+            ' Same hex parsing as the script. An empty or one-character command leaves
+            ' ByteArray_TX all zeros.
+            If Not IsHexFrame(CommandString) Then
                 MessageBox.Show("TX Data must be hex digits, at most 101 bytes.")
                 Exit Sub
             End If
-            For i = 0 To Len(Tmp_CMD) - 2 Step 2
-                Result(i / 2) = CLng("&H" & Mid(Tmp_CMD, i + 1, 2))
+            For i = 0 To Len(CommandString) - 2 Step 2
+                ByteArray_TX(i / 2) = CLng("&H" & Mid(CommandString, i + 1, 2))
             Next i
 
             'Set Auto-Refresh Flag
@@ -695,15 +695,15 @@ Partial Public Class Microreader
                 TB_EMV_ErrorCount.Text = Error_Counter
                 TB_EMV_Reader_RX.Clear()
 
-                If SerialUtil.Send_Receive_Bin_COM(Result, 30, 100, tmparray) = False Then
+                If SerialUtil.Send_Receive_Bin_COM(ByteArray_TX, 30, 100, ByteArray_RX) = False Then
                     TB_EMV_Reader_RX.Text += "RX error"
                 Else
                     'Read response
-                    If tmparray(0) = 1 Then
+                    If ByteArray_RX(0) = 1 Then
                         'Answer
                         Answer = ""
-                        For j = 0 To tmparray(1) + 2 'bytelength is at pos 1
-                            Answer += Convert.ToString(tmparray(j), 16).PadLeft(2, "0"c).ToUpper()
+                        For j = 0 To ByteArray_RX(1) + 2 'bytelength is at pos 1
+                            Answer += Convert.ToString(ByteArray_RX(j), 16).PadLeft(2, "0"c).ToUpper()
                         Next j
 
                         TB_EMV_Reader_RX.Text += Answer

@@ -3,7 +3,7 @@ Partial Public Class Microreader
 
     Private Sub Button_Reader_Send_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Reader_Send.Click
 
-        Dim StringToSend As String = ""
+        Dim Answer As String = ""
 
         Dim ByteArray_TX(100) As Byte
         Dim ByteArray_RX(100) As Byte
@@ -92,39 +92,39 @@ Partial Public Class Microreader
             Exit Sub
         End If
 
-        StringToSend = ""
+        Answer = ""
         ' A frame is start byte, length byte, data and BCC, so it holds RX(1)+3 bytes at indices 0
         ' to RX(1)+2. A length byte of 2 gives k = 0..4. The stop at k = 100 keeps the index
         ' inside the 101-byte buffer when the length byte is large.
         For k = 0 To ByteArray_RX(1) + 2
-            StringToSend = StringToSend & Convert.ToString(ByteArray_RX(k), 16).PadLeft(2, CChar("0")).ToUpper
+            Answer = Answer & Convert.ToString(ByteArray_RX(k), 16).PadLeft(2, CChar("0")).ToUpper
             If k = 100 Then
                 Exit For
             End If
         Next k
-        TB_Reader_RX.Text = TB_Reader_RX.Text & StringToSend & vbCrLf
+        TB_Reader_RX.Text = TB_Reader_RX.Text & Answer & vbCrLf
         TB_Reader_RX.SelectionStart = Len(TB_Reader_RX.Text)
         TB_Reader_RX.ScrollToCaret()
 
         ' A BCC mismatch shows a message box. The frame has already been added to the log.
-        CheckBCC(StringToSend)
+        CheckBCC(Answer)
         Application.DoEvents()
 
         ' Further frames keep being read and logged for as long as Receive_Bin_COM returns True.
         Do While SerialUtil.Receive_Bin_COM(ByteArray_RX) = True
 
-            StringToSend = ""
+            Answer = ""
             For k = 0 To ByteArray_RX(1) + 2
-                StringToSend = StringToSend & Convert.ToString(ByteArray_RX(k), 16).PadLeft(2, CChar("0")).ToUpper
+                Answer = Answer & Convert.ToString(ByteArray_RX(k), 16).PadLeft(2, CChar("0")).ToUpper
                 If k = 100 Then
                     Exit For
                 End If
             Next k
-            TB_Reader_RX.Text = TB_Reader_RX.Text & StringToSend & vbCrLf
+            TB_Reader_RX.Text = TB_Reader_RX.Text & Answer & vbCrLf
             TB_Reader_RX.SelectionStart = Len(TB_Reader_RX.Text)
             TB_Reader_RX.ScrollToCaret()
 
-            CheckBCC(StringToSend)
+            CheckBCC(Answer)
             Application.DoEvents()
         Loop
 
@@ -171,7 +171,7 @@ Partial Public Class Microreader
 
     Private Sub Display_Reader_Status()
 
-        Dim StringToSend As String = ""
+        Dim Resultstring As String = ""
         Dim RXString As String = ""
 
         TB_Reader_Config.Clear()
@@ -182,120 +182,120 @@ Partial Public Class Microreader
         ' When Get_Firmware_Version leaves RXString as "COM Error", no further queries are sent
         ' and only the error line is shown.
         If Not RXString = "COM Error" Then
-            GenStr_Firmware_Version(RXString, StringToSend)
+            GenStr_Firmware_Version(RXString, Resultstring)
             ' This first assignment replaces the text; every later line appends. The order of
             ' calls below is the order of lines in the listing, and the empty lines separate
             ' groups.
-            TB_Reader_Config.Text = StringToSend & vbCrLf
+            TB_Reader_Config.Text = Resultstring & vbCrLf
             Get_Protocol_Version(RXString)
-            GenStr_Protocol_Version(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Protocol_Version(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             Get_HW_Type(RXString)
-            GenStr_HW_Type(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_HW_Type(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             Get_Build_DateTime(RXString)
-            GenStr_Build_DateTime(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Build_DateTime(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
             Get_Serialnumber(RXString)
-            GenStr_Serialnumber(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Serialnumber(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Serial_Port_Speed(RXString)
-            GenStr_Serial_Port_Speed(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Serial_Port_Speed(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_OKT_Signal_Timing(RXString)
-            GenStr_OKT_Signal_Timing(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_OKT_Signal_Timing(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_STAT_Signal_Mode(RXString)
-            GenStr_STAT_Signal_Mode(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_STAT_Signal_Mode(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_PWM_Timing(RXString)
-            GenStr_PWM_Timing(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_PWM_Timing(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
 
             Get_PWM_RW_Timing(RXString)
-            GenStr_PWM_RW_Timing(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_PWM_RW_Timing(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
 
             Get_PPM_Timing(RXString)
-            GenStr_PPM_Timing(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_PPM_Timing(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
 
             Get_BLC_HDXplus_Timing(RXString)
-            GenStr_BLC_HDXplus_Timing(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_BLC_HDXplus_Timing(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
 
             Get_BLC_Auto_Timing(RXString)
-            GenStr_BLC_Auto_Timing(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_BLC_Auto_Timing(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Duration_Powerburst1(RXString)
-            GenStr_Duration_Powerburst1(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Duration_Powerburst1(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             Get_Duration_Powerburst2(RXString)
-            GenStr_Duration_Powerburst2(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Duration_Powerburst2(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Downlink_CRC_HDXplus(RXString)
-            GenStr_Downlink_CRC_HDXplus(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Downlink_CRC_HDXplus(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             Get_Uplink_CRC_HDXplus(RXString)
-            GenStr_Uplink_CRC_HDXplus(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Uplink_CRC_HDXplus(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Check_RW_DataCRC_ECM(RXString)
-            GenStr_Check_RW_DataCRC_ECM(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Check_RW_DataCRC_ECM(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             Get_Check_MPT_DataBCC_ECM(RXString)
-            GenStr_Check_MPT_DataBCC_ECM(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Check_MPT_DataBCC_ECM(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_BLC_Auto_SOF_Pattern(RXString)
-            GenStr_BLC_Auto_SOF_Pattern(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_BLC_Auto_SOF_Pattern(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Status_SIG_IN0(RXString)
-            GenStr_Status_SIG_IN0(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Status_SIG_IN0(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             Get_Status_SIG_IN1(RXString)
-            GenStr_Status_SIG_IN1(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Status_SIG_IN1(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Status_SIG_OUT0(RXString)
-            GenStr_Status_SIG_OUT0(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Status_SIG_OUT0(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             Get_Status_SIG_OUT1(RXString)
-            GenStr_Status_SIG_OUT1(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Status_SIG_OUT1(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_BSP_send_LowBitFreq(RXString)
-            GenStr_BSP_send_LowBitFreq(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_BSP_send_LowBitFreq(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_Demodulation_Threshold(RXString)
-            GenStr_Demodulation_Threshold(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_Demodulation_Threshold(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
             TB_Reader_Config.Text = TB_Reader_Config.Text & vbCrLf
 
             Get_External_RFM(RXString)
-            GenStr_External_RFM(RXString, StringToSend)
-            TB_Reader_Config.Text = TB_Reader_Config.Text & StringToSend & vbCrLf
+            GenStr_External_RFM(RXString, Resultstring)
+            TB_Reader_Config.Text = TB_Reader_Config.Text & Resultstring & vbCrLf
 
         Else
             TB_Reader_Config.Text = TB_Reader_Config.Text & "Reader Communication Error" & vbCrLf

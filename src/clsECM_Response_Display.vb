@@ -61,21 +61,21 @@ Public Class clsECM_Response_Display
 
     Private Function CheckBCC(ByVal ProtocolString As String) As Boolean
 
-        Dim a As Integer
+        Dim BCCSum As Integer
         Dim BCC As Integer
-        Dim b As Integer
+        Dim Counter As Integer
 
-        a = 0
+        BCCSum = 0
 
         ' XORs every byte from the length byte through the last data byte, leaving out the start
         ' byte and the BCC. The string must have an even number of hex characters.
-        For b = 3 To Len(ProtocolString) - 2 Step 2
-            a = a Xor Utility.HexToByte(Mid(ProtocolString, b, 2))
+        For Counter = 3 To Len(ProtocolString) - 2 Step 2
+            BCCSum = BCCSum Xor Utility.HexToByte(Mid(ProtocolString, Counter, 2))
         Next
 
         BCC = CInt(CLng("&h" & Mid(ProtocolString, Len(ProtocolString) - 1, 2)))
 
-        If BCC = a Then Return True Else Return False
+        If BCC = BCCSum Then Return True Else Return False
 
     End Function
 
@@ -165,18 +165,18 @@ Public Class clsECM_Response_Display
 
     Private Sub CheckRXBCC()
 
-        Dim a As Integer
-        Dim b As Integer
+        Dim BCCSum As Integer
+        Dim Counter As Integer
 
-        a = 0
+        BCCSum = 0
 
-        For b = 3 To Len(TextBox_RX_from_Reader.Text) - 2 Step 2
-            a = a Xor Utility.HexToByte(Mid(TextBox_RX_from_Reader.Text, b, 2))
+        For Counter = 3 To Len(TextBox_RX_from_Reader.Text) - 2 Step 2
+            BCCSum = BCCSum Xor Utility.HexToByte(Mid(TextBox_RX_from_Reader.Text, Counter, 2))
         Next
 
         ' Compared as text, not as numbers, so the reply's BCC characters must match the case and
         ' form of characters 3 to 4 of Utility.DecToHex.
-        If (Mid(Utility.DecToHex(a), 3, 2) <> _
+        If (Mid(Utility.DecToHex(BCCSum), 3, 2) <> _
             (Mid(TextBox_RX_from_Reader.Text, Len(TextBox_RX_from_Reader.Text) - 1, 2))) Then
 
             Indicator_BCC.Text = "BCC Error"
@@ -381,7 +381,7 @@ Public Class clsECM_Response_Display
 
         Dim StatusByte1 As Integer
         Dim StatusByte2 As Integer
-        Dim a As Boolean = True
+        Dim StatusOk As Boolean = True
 
         TextBox_Status1_Description.Text = ""
         TextBox_Status2_Description.Text = ""
@@ -395,7 +395,7 @@ Public Class clsECM_Response_Display
         End Try
 
         ' Only status 1 equal to 0 lets the caller decode data fields.
-        If StatusByte1 <> 0 Then a = False
+        If StatusByte1 <> 0 Then StatusOk = False
         TextBox_Status2.Text = Mid(TextBox_RX_from_Reader.Text, 7, 2)
 
         Try
@@ -479,7 +479,7 @@ Public Class clsECM_Response_Display
             End Select
         End If
 
-        If a Then Return True Else Return False
+        If StatusOk Then Return True Else Return False
 
     End Function
 

@@ -112,15 +112,15 @@ Public Class clsLegacy_Microreader_LMP
         ' ClearProtocolData.
         pProtocolString = Mid(pProtocolString, 1, 2) & Me.pProtocolDataBytes.CmdLength & Mid(pProtocolString, 5, Len(pProtocolString) - 4)
         'Create BCC ---------------------------------------
-        Dim tmp As Integer
-        tmp = 0
+        Dim BCC As Integer
+        BCC = 0
         ' Mid starts at position (i * 2) + 1, which is 3 when i is 1. The XOR therefore skips the
         ' start byte and begins at the length byte, so the length must be spliced in before this
         ' loop.
         For i = 1 To Len(Me.ProtocolString)
-            tmp = tmp Xor Utility.HexToByte(Mid(Me.ProtocolString, (i * 2) + 1, 2))
+            BCC = BCC Xor Utility.HexToByte(Mid(Me.ProtocolString, (i * 2) + 1, 2))
         Next
-        Me.pProtocolDataBytes.BCC = Mid(Utility.DecToHex(tmp), 3, 2)
+        Me.pProtocolDataBytes.BCC = Mid(Utility.DecToHex(BCC), 3, 2)
         Me.pProtocolString = Me.pProtocolString & pProtocolDataBytes.BCC
 
 
@@ -181,7 +181,7 @@ Public Class clsLegacy_Microreader_LMP
     Private Sub Build_Command_Field_1()
         Dim cmdreader As Integer
         cmdreader = 0
-        Dim strDataLen As Integer
+        Dim DataLength As Integer
         Dim i As Integer
         Dim ii As Integer
         ' Bits 1 and 0 hold the mode, taken from the combo box text. Any text not listed leaves 0.
@@ -272,10 +272,10 @@ Public Class clsLegacy_Microreader_LMP
             ' Rounds up to whole bytes. For example, 3 hex digits give 2 bytes. The designer
             ' limits the text to 36 characters, which is at most 18 bytes, matching Data indices 0
             ' to 17.
-            strDataLen = ((Len(Me.TextBox_Data_Data.Text)) + 1) \ 2
-            Me.TextBox_Data_DataLength.Text = strDataLen
+            DataLength = ((Len(Me.TextBox_Data_Data.Text)) + 1) \ 2
+            Me.TextBox_Data_DataLength.Text = DataLength
 
-            pProtocolDataBytes.DataLenght = Hex(strDataLen).PadLeft(2, "0")
+            pProtocolDataBytes.DataLenght = Hex(DataLength).PadLeft(2, "0")
 
             ' start with shortest data, the LSB
             If Len(Me.TextBox_Data_Data.Text) = 1 Then
@@ -347,8 +347,8 @@ Public Class clsLegacy_Microreader_LMP
 
     '****************************************************************************************************************
     Private Sub Special_Write_Timing_Data()
-        Dim Hexvar As String
-        Dim tempvar As String
+        Dim toffHighvar As String
+        Dim toffLowvar As String
 
         '*********** toffLow *********************************************************
 
@@ -358,9 +358,9 @@ Public Class clsLegacy_Microreader_LMP
             ' "2C" and MSB "01", a fraction dropped. Out-of-range values give "<>" and non-numeric
             ' values give "??".
             If Me.Textbox_TX_CommandMode_Power_toffLow_Timing.Text >= 28 And Me.Textbox_TX_CommandMode_Power_toffLow_Timing.Text <= 2044 Then
-                tempvar = Convert.ToString(Convert.ToUInt16(Fix(Me.Textbox_TX_CommandMode_Power_toffLow_Timing.Text)), 16).PadLeft(4, "0").ToUpper
-                pProtocolDataBytes.toffLowLSB = Mid(tempvar, 3, 2)
-                pProtocolDataBytes.toffLowMSB = Mid(tempvar, 1, 2)
+                toffLowvar = Convert.ToString(Convert.ToUInt16(Fix(Me.Textbox_TX_CommandMode_Power_toffLow_Timing.Text)), 16).PadLeft(4, "0").ToUpper
+                pProtocolDataBytes.toffLowLSB = Mid(toffLowvar, 3, 2)
+                pProtocolDataBytes.toffLowMSB = Mid(toffLowvar, 1, 2)
             Else
                 pProtocolDataBytes.toffLowLSB = "<>"
                 pProtocolDataBytes.toffLowMSB = "<>"
@@ -390,9 +390,9 @@ Public Class clsLegacy_Microreader_LMP
 
         If IsNumeric(Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text) Then
             If Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text >= 28 And Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text <= 2044 Then
-                Hexvar = Convert.ToString(Convert.ToUInt16(Fix(Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text)), 16).PadLeft(4, "0").ToUpper
-                pProtocolDataBytes.toffHighLSB = Mid(Hexvar, 3, 2)
-                pProtocolDataBytes.toffHighMSB = Mid(Hexvar, 1, 2)
+                toffHighvar = Convert.ToString(Convert.ToUInt16(Fix(Me.Textbox_TX_CommandMode_Power_toffHigh_Timing.Text)), 16).PadLeft(4, "0").ToUpper
+                pProtocolDataBytes.toffHighLSB = Mid(toffHighvar, 3, 2)
+                pProtocolDataBytes.toffHighMSB = Mid(toffHighvar, 1, 2)
             Else
                 pProtocolDataBytes.toffHighLSB = "<>"
                 pProtocolDataBytes.toffHighMSB = "<>"
@@ -507,13 +507,13 @@ Public Class clsLegacy_Microreader_LMP
     End Sub
 
     Private Sub TextBox_Data_Data_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox_Data_Data.TextChanged
-        Dim tmp As Integer
+        Dim pos As Integer
         'save the location
-        tmp = Me.TextBox_Data_Data.SelectionStart
+        pos = Me.TextBox_Data_Data.SelectionStart
         'make uppercase and restore location
         Me.TextBox_Data_Data.Text = Me.TextBox_Data_Data.Text.ToUpper
         ' Assigning Text moves the caret, so the saved position is restored here.
-        Me.TextBox_Data_Data.SelectionStart = tmp
+        Me.TextBox_Data_Data.SelectionStart = pos
         'check for hex
         If Utility.IsHexStr(Me.TextBox_Data_Data.Text) Then
             Me.TextBox_Data_Data.BackColor = System.Drawing.SystemColors.Control
