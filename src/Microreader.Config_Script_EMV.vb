@@ -14,7 +14,6 @@ Partial Public Class Microreader
     ''' </summary>
     Private Sub Button_Write_Reader_Status_to_File_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Write_Reader_Status_to_XML.Click
         Dim Answer As String = ""
-        Dim Protocoll As String = ""
 
         Dim Settings As New XmlWriterSettings
         Settings.Indent = True

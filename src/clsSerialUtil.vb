@@ -34,19 +34,12 @@ Public Class clsSerialUtil
     '
     '-------------------------------------------------------------------------------------------------------------------------------
     Public Function Send_Receive_COM(ByVal Send_Buffer As String, ByVal Chars_expected As Integer, ByVal Receive_Delay As Single, ByRef Receive_Buffer As String) As Boolean
-        Dim Read_CycleCount As Integer = 0
         Dim Chars_received As Boolean
         Dim Timeout_Timer As Date
         Dim Timer_Start As Date
-        Dim Err_occured As Boolean
-        Dim Query_Result As String
-        Dim Log_MSG As String
         Dim ReadData As String = ""
         Dim Event_occured As Boolean = False
         Chars_received = False
-        Err_occured = False
-        Dim myReaderInfo As New clsReaderInfo
-        Dim temp As Int32
         If Port.PortName.StartsWith("COM") And IsNumeric(Mid(Port.PortName, 4)) Then
             If Not Port.IsOpen Then
                 Try
@@ -174,21 +167,13 @@ Public Class clsSerialUtil
     '
     '-------------------------------------------------------------------------------------------------------------------------------
     Public Function Send_Receive_Bin_COM(ByVal Send_Buffer() As Byte, ByVal BytesToWrite As Integer, ByVal Receive_Delay As Single, ByRef Receive_Buffer() As Byte) As Boolean
-        Dim Read_CycleCount As Integer = 0
         Dim Expect_DataLength As Integer
         Dim BytesReceived As Int32
         Dim Timeout_Timer As Date
         Dim Timer_Start As Date
-        Dim Err_occured As Boolean
-        Dim Query_Result As String
-        Dim Log_MSG As String
-        Dim ReadData As String = ""
         Dim Event_occured As Boolean = False
         Dim BytesReadCount As Object
         BytesReceived = 0
-        Err_occured = False
-        Dim myReaderInfo As New clsReaderInfo
-        Dim temp As Int32
         Dim st As String = ""
 
         Dim index2 As Integer
@@ -325,21 +310,13 @@ Public Class clsSerialUtil
     '
     '-------------------------------------------------------------------------------------------------------------------------------
     Public Function Send_Receive_Bin_COM_Script(ByVal Send_Buffer() As Byte, ByVal BytesToWrite As Integer, ByVal Receive_Delay As Single, ByRef Receive_Buffer() As Byte) As Boolean
-        Dim Read_CycleCount As Integer = 0
         Dim Expect_DataLength As Integer
         Dim BytesReceived As Int32
         Dim Timeout_Timer As Date
         Dim Timer_Start As Date
-        Dim Err_occured As Boolean
-        Dim Query_Result As String
-        Dim Log_MSG As String
-        Dim ReadData As String = ""
         Dim Event_occured As Boolean = False
         Dim BytesReadCount As Object
         BytesReceived = 0
-        Err_occured = False
-        Dim myReaderInfo As New clsReaderInfo
-        Dim temp As Int32
         If Port.PortName.StartsWith("COM") And IsNumeric(Mid(Port.PortName, 4)) Then
             If Not Port.IsOpen Then
                 Try
@@ -435,15 +412,9 @@ Public Class clsSerialUtil
     Public Function Receive_Bin_COM(ByRef Receive_Buffer() As Byte) As Boolean
         Dim Expect_DataLength As Integer
         Dim BytesReceived As Int32
-        Dim Err_occured As Boolean
-        Dim Query_Result As String
-        Dim Log_MSG As String
-        Dim ReadData As String = ""
         Dim Event_occured As Boolean = False
         Dim BytesReadCount As Object
         BytesReceived = 0
-        Err_occured = False
-        Dim myReaderInfo As New clsReaderInfo
 
         If Port.PortName.StartsWith("COM") And IsNumeric(Mid(Port.PortName, 4)) Then
             If Not Port.IsOpen Then
