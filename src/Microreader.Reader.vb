@@ -10,9 +10,8 @@ Partial Public Class Microreader
         TB_Reader_TX.Text = ""
 
         Dim i As Integer
-        Dim j As Integer
         Dim k As Integer
-        Dim BCC As String
+        Dim BCC As Integer
         Dim DataLength As Integer
 
         ' Waits about 100 ms. DoEvents inside the loop lets other UI events, including another
@@ -44,17 +43,17 @@ Partial Public Class Microreader
 
         If CB_Reader_AddBCC.Checked Then
 
-            BCC = CStr(0)
+            BCC = 0
 
             For i = 1 To Len(CommandString)
                 ' Character positions 3, 5, 7, … are read, so the XOR starts at the length byte
                 ' and the 01 start byte never enters the BCC. CheckBCC uses the same rule,
                 ' starting at position 3.
-                BCC = CStr(CLng(BCC) Xor HexToByte(Mid(CommandString, i * 2 + 1, 2)))
+                BCC = BCC Xor HexToByte(Mid(CommandString, i * 2 + 1, 2))
             Next i
 
             ' Characters 3-4 of DecToHex's result are appended as the BCC byte.
-            CommandString = CommandString & Mid(DecToHex(CLng(BCC)), 3, 2)
+            CommandString = CommandString & Mid(DecToHex(BCC), 3, 2)
 
         End If
 
@@ -97,7 +96,7 @@ Partial Public Class Microreader
         ' to RX(1)+2. A length byte of 2 gives k = 0..4. The stop at k = 100 keeps the index
         ' inside the 101-byte buffer when the length byte is large.
         For k = 0 To ByteArray_RX(1) + 2
-            Answer = Answer & Convert.ToString(ByteArray_RX(k), 16).PadLeft(2, CChar("0")).ToUpper
+            Answer = Answer & Convert.ToString(ByteArray_RX(k), 16).PadLeft(2, "0"c).ToUpper
             If k = 100 Then
                 Exit For
             End If
@@ -115,7 +114,7 @@ Partial Public Class Microreader
 
             Answer = ""
             For k = 0 To ByteArray_RX(1) + 2
-                Answer = Answer & Convert.ToString(ByteArray_RX(k), 16).PadLeft(2, CChar("0")).ToUpper
+                Answer = Answer & Convert.ToString(ByteArray_RX(k), 16).PadLeft(2, "0"c).ToUpper
                 If k = 100 Then
                     Exit For
                 End If
@@ -346,7 +345,7 @@ Partial Public Class Microreader
         ' trim must fit in two hex digits, or the frame no longer matches its length byte. The
         ' caller sends at most 3F.
         CommandString = "0104800336"
-        CommandString = CommandString & Hex(Trim_Value).PadLeft(2, CChar("0"))
+        CommandString = CommandString & Hex(Trim_Value).PadLeft(2, "0"c)
 
         For i = 1 To Len(CommandString)
             BCC = BCC Xor HexToByte(Mid(CommandString, i * 2 + 1, 2))

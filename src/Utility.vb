@@ -6,11 +6,10 @@ Friend Module Utility
     ''' string returns True.
     ''' </summary>
     Public Function IsHexStr(ByVal HexValue As String) As Boolean
-        Dim a As Char, i As Integer
+        Dim i As Integer
 
         For i = 1 To Len(HexValue)
-            a = CChar(Mid(HexValue, i, 1))
-            If Not IsHex(CStr(a)) Then
+            If Not IsHex(Mid(HexValue, i, 1)) Then
                 IsHexStr = False
                 Exit Function
             End If
@@ -606,7 +605,7 @@ Friend Module Utility
                 If SerialNrDec = 13 Then
                     SerialNrDec = SerialNrDec + 1
                 End If
-                Interim = CStr(Chr(SerialNrDec + 55))
+                Interim = Chr(SerialNrDec + 55)
             End If
         ElseIf SerialNrDec > 35 Then
             Interim = "?"

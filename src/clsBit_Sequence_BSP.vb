@@ -192,8 +192,8 @@ Public Class clsBit_Sequence_BSP
 
                     ' The 16-bit burst time goes out high byte first, in the PowerBurst1 and then
                     ' the PowerPause slot.
-                    pProtocolDataBytes.PowerBurst1 = Convert.ToString(Convert.ToByte(MSB), 16).PadLeft(2, "0").ToUpper
-                    pProtocolDataBytes.PowerPause = Convert.ToString(Convert.ToByte(LSB), 16).PadLeft(2, "0").ToUpper
+                    pProtocolDataBytes.PowerBurst1 = Convert.ToString(MSB, 16).PadLeft(2, "0").ToUpper
+                    pProtocolDataBytes.PowerPause = Convert.ToString(LSB, 16).PadLeft(2, "0").ToUpper
                 Else
                     ' A time of 65536 ms or more is clamped to FFFF.
                     pProtocolDataBytes.PowerBurst1 = "FF"
@@ -221,10 +221,10 @@ Public Class clsBit_Sequence_BSP
 
                     LSB = CUInt(Textbox_Power_Burst_2_Timing.Text) And &HFF
                     MSB = (CUInt(Textbox_Power_Burst_2_Timing.Text) And &HFF00) / 256
-                    pProtocolDataBytes.PowerBurst2 = Convert.ToString(Convert.ToByte(MSB), 16).PadLeft(2, "0").ToUpper
+                    pProtocolDataBytes.PowerBurst2 = Convert.ToString(MSB, 16).PadLeft(2, "0").ToUpper
                     ' The burst 2 time uses the PowerBurst2 and toffLowLSB slots, high byte first
                     ' as for burst 1.
-                    pProtocolDataBytes.toffLowLSB = Convert.ToString(Convert.ToByte(LSB), 16).PadLeft(2, "0").ToUpper
+                    pProtocolDataBytes.toffLowLSB = Convert.ToString(LSB, 16).PadLeft(2, "0").ToUpper
 
                 Else
                     pProtocolDataBytes.PowerBurst2 = "FF"

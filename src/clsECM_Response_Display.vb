@@ -38,21 +38,21 @@ Public Class clsECM_Response_Display
         ' (start, length and BCC characters). Example: length byte 03 needs a 12-character string.
         ' A rejected string leaves the device, command and raw flag as they were.
         If (Len(TXString) > 8 AndAlso CheckBCC(TXString) AndAlso Mid(TXString, 1, 2) = "01" AndAlso _
-            CInt(CLng("&h" & Mid(TXString, 3, 2)) * 2) = Len(TXString) - 6 AndAlso _
+            CLng("&h" & Mid(TXString, 3, 2)) * 2 = Len(TXString) - 6 AndAlso _
             (Mid(TXString, 5, 2) = "80" Or Mid(TXString, 5, 2) = "81" Or Mid(TXString, 5, 2) = "82") AndAlso _
-            ((CInt(CLng("&h" & Mid(TXString, 7, 2)))) And 128) = 0) _
+            (CLng("&h" & Mid(TXString, 7, 2)) And 128) = 0) _
         Then
 
             ' Device code is the low 6 bits (0 to 63), and bit 6 asks for raw data.
-            pDeviceCode = (CInt(CLng("&h" & Mid(TXString, 7, 2)))) And 63
+            pDeviceCode = CLng("&h" & Mid(TXString, 7, 2)) And 63
             TextBox_Selected_Device.Text = Hex(pDeviceCode).PadLeft(2, "0"c)
-            If ((CInt(CLng("&h" & Mid(TXString, 7, 2)))) And 64) Then
+            If (CLng("&h" & Mid(TXString, 7, 2)) And 64) Then
                 pRawDataRequested = True
             Else
                 pRawDataRequested = False
             End If
 
-            pDeviceCommand = (CInt(CLng("&h" & Mid(TXString, 9, 2))))
+            pDeviceCommand = CLng("&h" & Mid(TXString, 9, 2))
             TextBox_Selected_Command.Text = Hex(pDeviceCommand).PadLeft(2, "0"c)
 
         End If
@@ -73,7 +73,7 @@ Public Class clsECM_Response_Display
             BCCSum = BCCSum Xor Utility.HexToByte(Mid(ProtocolString, Counter, 2))
         Next
 
-        BCC = CInt(CLng("&h" & Mid(ProtocolString, Len(ProtocolString) - 1, 2)))
+        BCC = CLng("&h" & Mid(ProtocolString, Len(ProtocolString) - 1, 2))
 
         If BCC = BCCSum Then Return True Else Return False
 
@@ -192,29 +192,19 @@ Public Class clsECM_Response_Display
     End Sub
 
     Private Sub DecodeRAW()
-        Dim b As String
-
-        b = "Raw Data (LSB...MSB)"
-
         ' Skips start, length and both status bytes (8 characters) and drops the 2 BCC characters.
         ' Any number of raw bytes may follow the status bytes.
         If CheckLength(Math.Max(Len(TextBox_RX_from_Reader.Text) \ 2 - 3, 2)) Then Exit Sub
-        Call DispData1(Mid(TextBox_RX_from_Reader.Text, 9, Len(TextBox_RX_from_Reader.Text) - 10), b)
+        Call DispData1(Mid(TextBox_RX_from_Reader.Text, 9, Len(TextBox_RX_from_Reader.Text) - 10), "Raw Data (LSB...MSB)")
 
     End Sub
 
     Private Sub DecodeLowBitFreq_RAW()
-        Dim b As String
-
-        b = "Low Bit Frequency"
-
         ' The first three data bytes are shown as a decimal number; the raw data starts after them
         ' at character 15, any number of bytes.
         If CheckLength(Math.Max(Len(TextBox_RX_from_Reader.Text) \ 2 - 3, 5)) Then Exit Sub
-        Call DispData1(CStr(CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 9, 6))), b)
-
-        b = "Raw Data (LSB...MSB)"
-        Call DispData2(Mid(TextBox_RX_from_Reader.Text, 15, Len(TextBox_RX_from_Reader.Text) - 16), b)
+        Call DispData1(CStr(CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 9, 6))), "Low Bit Frequency")
+        Call DispData2(Mid(TextBox_RX_from_Reader.Text, 15, Len(TextBox_RX_from_Reader.Text) - 16), "Raw Data (LSB...MSB)")
 
     End Sub
 
@@ -389,7 +379,7 @@ Public Class clsECM_Response_Display
         TextBox_Status1.Text = Mid(TextBox_RX_from_Reader.Text, 5, 2)
         Try
             ' A status byte that is not valid hex counts as 0.
-            StatusByte1 = CInt(CLng("&h" & TextBox_Status1.Text))
+            StatusByte1 = CLng("&h" & TextBox_Status1.Text)
         Catch
             StatusByte1 = 0
         End Try
@@ -399,7 +389,7 @@ Public Class clsECM_Response_Display
         TextBox_Status2.Text = Mid(TextBox_RX_from_Reader.Text, 7, 2)
 
         Try
-            StatusByte2 = CInt(CLng("&h" & TextBox_Status2.Text))
+            StatusByte2 = CLng("&h" & TextBox_Status2.Text)
         Catch
             StatusByte2 = 0
         End Try
@@ -494,7 +484,7 @@ Public Class clsECM_Response_Display
         ' characters is no whole frame.
         pResponseLength = (Len(TextBox_RX_from_Reader.Text) / 2) - 3
 
-        If (Length <> pResponseLength) Or (Len(TextBox_RX_from_Reader.Text) Mod 2 = 1) Or (pResponseLength <> CInt(CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 3, 2)))) Then
+        If (Length <> pResponseLength) Or (Len(TextBox_RX_from_Reader.Text) Mod 2 = 1) Or (pResponseLength <> CLng("&h" & Mid(TextBox_RX_from_Reader.Text, 3, 2))) Then
             TextBox_SelectionStatus.Text = "Response length error"
             Indicator_LengthByte.Text = "Length Byte Error"
             Indicator_LengthByte.BackColor = Color.Tomato
