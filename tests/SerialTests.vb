@@ -1,7 +1,7 @@
 Imports Microreader
 
 ''' <summary>
-''' The jobs that talk to the reader, with the stand-in reader answering on COM1.
+''' The tabs and menus that talk to the reader, with the stand-in reader answering on COM1.
 ''' </summary>
 Public Class SerialTests
 
