@@ -129,16 +129,6 @@ Partial Public Class Microreader
 
     End Sub
 
-    Private Sub Button_Reader_Xon_Xoff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Reader_Xon.Click, Button_Reader_Xoff.Click
-        Dim ByteArray_TX(100) As Byte
-        Dim ByteArray_RX(100) As Byte
-
-        ' XON (11 hex) or XOFF (13 hex). Clicked while Button_Reader_Send_Click follows a
-        ' continuous mode, XOFF ends its loop: no further frame arrives.
-        ByteArray_TX(0) = If(sender Is Button_Reader_Xon, 17, 19)
-        SerialUtil.Send_Receive_Bin_COM(ByteArray_TX, 1, 100, ByteArray_RX)
-    End Sub
-
     Private Sub ReaderSimulatorToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReaderSimulatorToolStripMenuItem.Click
         Debug.Show()
         Debug.BringToFront()

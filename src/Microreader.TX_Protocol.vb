@@ -250,12 +250,14 @@ Partial Public Class Microreader
 
     End Sub
 
-    Private Sub Button_Xon_Xoff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Xon.Click, Button_Xoff.Click
+    Private Sub Button_Xon_Xoff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Xon.Click, Button_Xoff.Click, Button_Reader_Xon.Click, Button_Reader_Xoff.Click
         Dim tx_packet(100) As Byte
         Dim rx_packet(100) As Byte
 
-        ' XON (11 hex) or XOFF (13 hex): Send_Receive_Bin_COM writes it as that one byte.
-        tx_packet(0) = If(sender Is Button_Xon, 17, 19)
+        ' XON (11 hex) or XOFF (13 hex): Send_Receive_Bin_COM writes it as that one byte. Clicked
+        ' while Button_Reader_Send_Click follows a continuous mode, XOFF ends its loop: no further
+        ' frame arrives.
+        tx_packet(0) = If(sender Is Button_Xon Or sender Is Button_Reader_Xon, 17, 19)
         SerialUtil.Send_Receive_Bin_COM(tx_packet, 1, 100, rx_packet)
     End Sub
 
